@@ -1,0 +1,70 @@
+Imports System.Diagnostics
+Imports VB = Microsoft.VisualBasic
+Imports System.Reflection
+Imports System.IO
+Imports DAO
+
+Partial Public Class GC
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    'Main entry point
+    <STAThread()> _
+    Public Shared Sub Main()
+        System.Windows.Forms.Application.Run(New GC())
+    End Sub
+
+    'Performs startup functions.
+    Private Sub GC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'This is the first form loaded, and invisible.
+        Try
+            CompactDSD()
+        Catch
+            End
+        End Try
+        End
+    End Sub
+
+    Private Sub CompactDSD()
+        Dim Path As String
+        Dim OldFileName As String
+        Dim NewFileName As String
+        Dim FileName As String
+        Dim TimeStnap As String
+        Dim engine As DBEngine
+        Dim m As [Module]
+        Dim fvi As FileVersionInfo
+
+        m = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
+        fvi = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
+
+        Path = m.FullyQualifiedName.Replace(m.Name, "")
+
+        OldFileName = Path & "\" & "dalrivelEX.dsd"
+        FileName = System.IO.Path.GetFileNameWithoutExtension(OldFileName)
+
+        Try
+            TimeStnap = Format(Now, "MMddyyyyHHmmss")
+            NewFileName = Path & "\" & FileName & TimeStnap & ".mdb"
+            ' Renaming first frees the original name; if this fails, nothing else runs.
+            VB.FileSystem.Rename(OldFileName, NewFileName)
+
+            engine = New DBEngineClass
+            ' Compaction writes a fresh file; the rename below expects it as dalrivelex.mdb in the
+            ' same folder.
+            engine.CompactDatabase(NewFileName, Path & "\" & FileName, Reflection.Missing.Value, Reflection.Missing.Value, ";pwd=YOUR_DB_PASSWORD")
+
+            VB.FileSystem.Rename(Path & "\" & "dalrivelex.mdb", OldFileName)
+            ' The timestamped copy is deleted only after the compacted file takes the original
+            ' name, so any earlier failure leaves it as the surviving data.
+            VB.FileSystem.Kill(NewFileName)
+        Catch ex As Exception
+        End Try
+    End Sub
+End Class
