@@ -19,6 +19,8 @@ Module support
     Public GalterenExists As Boolean
     Public RamsExists As Boolean
     Public BuccaneersExists As Boolean
+    Public FoxSportsExists As Boolean
+    Public FiftyCentExists As Boolean
 
     Private Const CSIDL_TEMPLATES As Integer = &H15
     Private Const CSIDL_STARTMENU As Integer = &HB

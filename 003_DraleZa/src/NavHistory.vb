@@ -6,6 +6,10 @@ Public Class NavHistory
         BrowserBased = 1
         MediaPlayer = 2
         News = 3
+        Link = 4
+        Browser = BrowserBased
+        navUrl = BrowserBased
+        navMneName = MediaPlayer
     End Enum
 
     Public Class NavItem

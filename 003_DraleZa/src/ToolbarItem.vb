@@ -72,6 +72,13 @@ Public Class ToolbarItem
         RamsWeb = 28
         RamsFantasy = 29
         Chat = 30
+        NavBack = BrowserBack
+        NavStop = BrowserStop
+        NavFwd = BrowserForward
+        NavRefresh = BrowserRefresh
+        NavHome = LorroriaHome
+        NavMail = LorroriaMail
+        NavWeb = LorroriaWeb
 
     End Enum
     Public Property ButtonAction() As ToolbarButtonActionEnum

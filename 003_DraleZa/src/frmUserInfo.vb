@@ -214,7 +214,7 @@ Public Class frmUserInfo
     Public Function GetRegStringLocalMachine(ByVal argKey As String, ByVal argValueName As String)
         Dim regKey As RegistryKey
         Dim Ret
-        regKey = Registry.LocalMachine
+        regKey = Microsoft.Win32.Registry.LocalMachine
         regKey = regKey.OpenSubKey(argKey)
         If regKey Is Nothing Then
             Return 0

@@ -56,11 +56,11 @@ Partial Public Class GC
             VB.FileSystem.Rename(OldFileName, NewFileName)
 
             engine = New DBEngineClass
-            ' Compaction writes a fresh file; the rename below expects it as dalrivelex.mdb in the
-            ' same folder.
+            ' Compaction writes a fresh file; given no extension, it is named dalrivelEX.mdb, in the
+            ' same folder, which the rename below expects.
             engine.CompactDatabase(NewFileName, Path & "\" & FileName, Reflection.Missing.Value, Reflection.Missing.Value, ";pwd=YOUR_DB_PASSWORD")
 
-            VB.FileSystem.Rename(Path & "\" & "dalrivelex.mdb", OldFileName)
+            VB.FileSystem.Rename(Path & "\" & "dalrivelEX.mdb", OldFileName)
             ' The timestamped copy is deleted only after the compacted file takes the original
             ' name, so any earlier failure leaves it as the surviving data.
             VB.FileSystem.Kill(NewFileName)

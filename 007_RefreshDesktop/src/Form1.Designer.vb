@@ -14,4 +14,15 @@ Partial Public Class Form1
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        '
+        'Form1
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(115, 0)
+        Me.Name = "Form1"
+        Me.Text = "RefreshDesktop"
+
+    End Sub
+
 End Class

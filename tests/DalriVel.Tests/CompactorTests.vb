@@ -1,0 +1,16 @@
+''' <summary>C1: GC compacts the database beside it and keeps its rows.</summary>
+Public Class CompactorTests
+
+    <Fact>
+    Public Sub CompactsTheDatabaseInPlace()
+        Using install As New Install()
+            install.Sql("INSERT INTO FileGroups (GroupID, GroupName, GroupImage, enabled) VALUES (401, 'Music Videos', 'MusicVideos.jpg', 1)")
+
+            Assert.Equal(0, install.Run(Path.Combine(install.Binex, "GC.exe")))
+
+            Assert.Equal(New Object() {"Music Videos"}, install.Sql("SELECT GroupName FROM FileGroups").ToArray())
+            Assert.Equal(New String() {"dalrivelEX.dsd"}, Directory.GetFiles(install.Binex, "dalrivel*").Select(Function(f) Path.GetFileName(f)).ToArray())
+        End Using
+    End Sub
+
+End Class

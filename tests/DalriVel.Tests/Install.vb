@@ -1,0 +1,57 @@
+''' <summary>
+''' A copy of the built install layout (out/) in a folder of its own, so a test runs the
+''' programs as installed without touching the build's own files.
+''' </summary>
+Public Class Install
+    Implements IDisposable
+
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "dalrivel-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Dim built As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../out"))
+        For Each source As String In Directory.GetFiles(built, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(Root, source.Substring(built.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            If Not source.EndsWith(".dsd-wal") AndAlso Not source.EndsWith(".dsd-shm") Then File.Copy(source, target)
+        Next
+        ' A fresh database from the shipped schema, whatever the build's copy holds.
+        File.Delete(Path.Combine(Binex, "dalrivelEX.dsd"))
+        Sql(File.ReadAllText(Path.Combine(built, "../002_GaltaTo/src/dalrivelEX.sql")))
+    End Sub
+
+    Public ReadOnly Property Binex As String
+        Get
+            Return Path.Combine(Root, "binex")
+        End Get
+    End Property
+
+    ''' <summary>Runs a program of the layout under Mono and waits for it to end by itself.</summary>
+    Public Function Run(ByVal program As String, Optional ByVal seconds As Integer = 120) As Integer
+        Dim info As New ProcessStartInfo("mono", """" & program & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(program)}
+        Using p As Process = Process.Start(info)
+            If Not p.WaitForExit(seconds * 1000) Then
+                p.Kill()
+                Throw New TimeoutException(program & " did not end within " & seconds & " s.")
+            End If
+            Return p.ExitCode
+        End Using
+    End Function
+
+    ''' <summary>Runs SQL on the installed database and returns the first column of each row.</summary>
+    Public Function Sql(ByVal text As String) As List(Of Object)
+        Dim rows As New List(Of Object)
+        Using connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Binex, "dalrivelEX.dsd"))
+            connection.Open()
+            Using command As New Mono.Data.Sqlite.SqliteCommand(text, connection), reader = command.ExecuteReader()
+                While reader.Read()
+                    rows.Add(reader.GetValue(0))
+                End While
+            End Using
+        End Using
+        Return rows
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
+    End Sub
+End Class
