@@ -1,6 +1,9 @@
 #!/usr/bin/env bash
-# Installs what DalriVel needs on Debian (run as root) and makes this machine's settings.
+# Installs what DalriVel needs on Debian (run as root, from this folder) and makes this machine's
+# settings, as the Windows setup did.
 set -euo pipefail
 export DEBIAN_FRONTEND=noninteractive
 apt-get update -qq
-apt-get install -y -qq mono-complete xvfb xauth sqlite3 libmono-sqlite4.0-cil > /dev/null
+apt-get install -y -qq mono-complete xvfb xauth sqlite3 libmono-sqlite4.0-cil gcc > /dev/null
+# The alert poller reads its folder from the registry; the default is a Windows path.
+csharp -e 'using (var key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\DalriVel")) key.SetValue("GlobalAlertPollingDirectory", "'"$PWD"'/out/binex");'

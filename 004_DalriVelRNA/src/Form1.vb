@@ -56,7 +56,7 @@ Public Class Form1
             End Try
 
             Try
-                Shell(Application.StartupPath + "\DalriVelAlert.exe", AppWinStyle.MinimizedFocus, False)
+                Shell(Application.StartupPath + "/DalriVelAlert.exe", AppWinStyle.MinimizedFocus, False)
             Catch ex As Exception
 
             End Try
@@ -124,8 +124,8 @@ Public Class Form1
             Dim SourceFile As String
             Dim DalriVelFile As String
 
-            SourceFile = pth + "\DalriVelMILEDEX.tmp"
-            DalriVelFile = pth + "\DalriVelMILEDEX.exe"
+            SourceFile = pth + "\GaltaTo.tmp"
+            DalriVelFile = pth + "\GaltaTo.exe"
 
             ' If the copy throws, Kill is skipped and the .tmp file is kept for a later run.
             FileCopy(SourceFile, DalriVelFile)

@@ -67,11 +67,11 @@ Namespace Global.System.Data.OleDb
             ' Jet opens an existing file only; SQLite would make a new, empty one.
             Dim file As String = DataSource
             If Not IO.File.Exists(file) Then Throw New OleDbException("Could not find file '" & file & "'.", Nothing)
-            Dim connection As New SqliteConnection("Data Source=" & file)
-            connection.Open()
             ' The code leaves readers open while other connections write; in WAL mode they do not
-            ' block each other.
-            Using pragma As New SqliteCommand("PRAGMA busy_timeout = 10000; PRAGMA journal_mode = WAL", connection)
+            ' block each other. (Named here, since Mono.Data.Sqlite's Open sets the journal mode.)
+            Dim connection As New SqliteConnection("Data Source=" & file & ";Journal Mode=Wal")
+            connection.Open()
+            Using pragma As New SqliteCommand("PRAGMA busy_timeout = 10000", connection)
                 pragma.ExecuteNonQuery()
             End Using
             Sqlite = connection

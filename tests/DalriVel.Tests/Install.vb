@@ -26,8 +26,8 @@ Public Class Install
     End Property
 
     ''' <summary>Runs a program of the layout under Mono and waits for it to end by itself.</summary>
-    Public Function Run(ByVal program As String, Optional ByVal seconds As Integer = 120) As Integer
-        Dim info As New ProcessStartInfo("mono", """" & program & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(program)}
+    Public Function Run(ByVal program As String, Optional ByVal seconds As Integer = 120, Optional ByVal arguments As String = "") As Integer
+        Dim info As New ProcessStartInfo("mono", """" & program & """ " & arguments) With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(program)}
         Using p As Process = Process.Start(info)
             If Not p.WaitForExit(seconds * 1000) Then
                 p.Kill()
@@ -49,6 +49,30 @@ Public Class Install
             End Using
         End Using
         Return rows
+    End Function
+
+    ''' <summary>Ends the service that mono-service runs from its lock file, if it runs.</summary>
+    Public Sub StopService()
+        Dim lockFile As String = Path.Combine(Path.GetTempPath(), "GaltaTo.service.lock")
+        If Not File.Exists(lockFile) Then Return
+        Try
+            Using p As Process = Process.GetProcessById(Integer.Parse(File.ReadAllText(lockFile).Trim()))
+                p.Kill()
+                p.WaitForExit()
+            End Using
+        Catch ex As ArgumentException
+        End Try
+        File.Delete(lockFile)
+    End Sub
+
+    ''' <summary>The processes running a program of this install, by its path on their command line.</summary>
+    Public Function Running(ByVal name As String) As List(Of Integer)
+        Dim found As New List(Of Integer)
+        For Each folder As String In Directory.GetDirectories("/proc")
+            Dim id As Integer
+            If Integer.TryParse(Path.GetFileName(folder), id) AndAlso File.Exists(Path.Combine(folder, "cmdline")) AndAlso File.ReadAllText(Path.Combine(folder, "cmdline")).Contains(Path.Combine(Binex, name & ".exe")) Then found.Add(id)
+        Next
+        Return found
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
