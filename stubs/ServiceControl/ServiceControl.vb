@@ -69,6 +69,8 @@ Namespace Global.System.ServiceProcess
         Public Sub Start()
             Dim image As String = ImagePath()
             If RunningProcessID() <> 0 Then Throw New InvalidOperationException("An instance of the service is already running.")
+            ' mono-service leaves its lock file when it stops, and will not start while one is there.
+            File.Delete(LockFile)
             Dim info As New ProcessStartInfo("mono-service", "-l:""" & LockFile & """ -d:""" & Path.GetDirectoryName(image) & """ """ & image & """") With {.UseShellExecute = False}
             Using p As Process = Process.Start(info)
                 p.WaitForExit()

@@ -19,6 +19,13 @@ Public Class Install
         Sql(File.ReadAllText(Path.Combine(built, "../002_GaltaTo/src/dalrivelEX.sql")))
     End Sub
 
+    ''' <summary>Where the shell and sound stand-ins log the calls of the programs that Run starts.</summary>
+    Public ReadOnly Property CallLog As String
+        Get
+            Return Path.Combine(Root, "calls.log")
+        End Get
+    End Property
+
     Public ReadOnly Property Binex As String
         Get
             Return Path.Combine(Root, "binex")
@@ -28,6 +35,7 @@ Public Class Install
     ''' <summary>Runs a program of the layout under Mono and waits for it to end by itself.</summary>
     Public Function Run(ByVal program As String, Optional ByVal seconds As Integer = 120, Optional ByVal arguments As String = "") As Integer
         Dim info As New ProcessStartInfo("mono", """" & program & """ " & arguments) With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(program)}
+        info.EnvironmentVariables("DALRIVEL_CALL_LOG") = CallLog
         Using p As Process = Process.Start(info)
             If Not p.WaitForExit(seconds * 1000) Then
                 p.Kill()
@@ -51,18 +59,25 @@ Public Class Install
         Return rows
     End Function
 
-    ''' <summary>Ends the service that mono-service runs from its lock file, if it runs.</summary>
+    Private Shared ReadOnly ServiceLockFile As String = Path.Combine(Path.GetTempPath(), "GaltaTo.service.lock")
+
+    ''' <summary>The process ID of the service that mono-service runs, or 0 when none runs.</summary>
+    Public Shared Function ServiceProcess() As Integer
+        Dim id As Integer
+        If File.Exists(ServiceLockFile) AndAlso Integer.TryParse(File.ReadAllText(ServiceLockFile).Trim(), id) AndAlso Directory.Exists("/proc/" & id) Then Return id
+        Return 0
+    End Function
+
+    ''' <summary>Ends the service that mono-service runs, if it runs.</summary>
     Public Sub StopService()
-        Dim lockFile As String = Path.Combine(Path.GetTempPath(), "GaltaTo.service.lock")
-        If Not File.Exists(lockFile) Then Return
-        Try
-            Using p As Process = Process.GetProcessById(Integer.Parse(File.ReadAllText(lockFile).Trim()))
+        Dim id As Integer = ServiceProcess()
+        If id <> 0 Then
+            Using p As Process = Process.GetProcessById(id)
                 p.Kill()
                 p.WaitForExit()
             End Using
-        Catch ex As ArgumentException
-        End Try
-        File.Delete(lockFile)
+        End If
+        File.Delete(ServiceLockFile)
     End Sub
 
     ''' <summary>The processes running a program of this install, by its path on their command line.</summary>
