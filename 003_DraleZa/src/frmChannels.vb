@@ -269,7 +269,7 @@ Public Class frmChannels
         Try
             ' A missing or unreadable header image hides the picture box instead of stopping the
             ' form from loading.
-            Me.picSelectChannels.Image = New System.Drawing.Bitmap(Application.StartupPath & "\images\picSelectChannels.jpg")
+            Me.picSelectChannels.Image = New System.Drawing.Bitmap(Application.StartupPath & "/images/picSelectChannels.jpg")
         Catch ex As Exception
             Me.picSelectChannels.Visible = False
         End Try

@@ -105,7 +105,7 @@ Public Class frmOptions
         Me.Width = 300
         Me.BackColor = MPBackColor
         Try
-            picOptions.Image = New Bitmap(Application.StartupPath & "\images\picoptions.jpg")
+            picOptions.Image = New Bitmap(Application.StartupPath & "/images/picoptions.jpg")
         Catch ex As Exception
             ' A missing or unreadable image file only hides the picture rather than failing the
             ' load.

@@ -82,7 +82,7 @@ Public Class frmUserInfo
         End If
         ' The banner image is optional; if it cannot be loaded, the picture box is hidden.
         Try
-            picUserInfo.Image = New Bitmap(Application.StartupPath & "\images\picUserInfo.jpg")
+            picUserInfo.Image = New Bitmap(Application.StartupPath & "/images/picUserInfo.jpg")
         Catch ex As Exception
             'File most likely doesn't exist
             picUserInfo.Visible = False

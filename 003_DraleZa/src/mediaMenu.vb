@@ -206,12 +206,12 @@ Public Class mediaMenu
 
             Try
                 If GrouphasNewVideos Then
-                    PB1.Image = New Bitmap(Me.StartupPath & "\images\Channel.jpg")
+                    PB1.Image = New Bitmap(Me.StartupPath & "/images/Channel.jpg")
                 Else
-                    PB1.Image = New Bitmap(Me.StartupPath & "\images\Channel.jpg")
+                    PB1.Image = New Bitmap(Me.StartupPath & "/images/Channel.jpg")
                 End If
             Catch ex As Exception
-                PB1.Image = New Bitmap(Me.StartupPath & "\images\Channel.jpg")
+                PB1.Image = New Bitmap(Me.StartupPath & "/images/Channel.jpg")
             End Try
 
 
@@ -275,7 +275,7 @@ Public Class mediaMenu
                     If mFileGroup.FileSets.GetUpperBound(0) > maxsetsperchannel Then
                         Dim UPArrow As New PictureBox
 
-                        UPArrow.Image = New Bitmap(Me.StartupPath & "\images\navup.png")
+                        UPArrow.Image = New Bitmap(Me.StartupPath & "/images/navup.png")
 
                         UPArrow.Top = i
                         UPArrow.SizeMode = PictureBoxSizeMode.StretchImage
@@ -325,13 +325,13 @@ Public Class mediaMenu
                                             ' New videos use the thumbnail file name with "-NEW"
                                             ' appended. If that file fails to load, Thumb.jpg-NEW
                                             ' is tried instead.
-                                            PB2.Image = New Bitmap(Me.StartupPath & "\images\" & mFileset.Thumbnail & "-NEW")
+                                            PB2.Image = New Bitmap(Me.StartupPath & "/images/" & mFileset.Thumbnail & "-NEW")
                                         Catch ex As Exception
-                                            PB2.Image = New Bitmap(Me.StartupPath & "\images\" & "Thumb.jpg-NEW")
+                                            PB2.Image = New Bitmap(Me.StartupPath & "/images/" & "Thumb.jpg-NEW")
 
                                         End Try
                                     Else
-                                        PB2.Image = New Bitmap(Me.StartupPath & "\images\" & mFileset.Thumbnail)
+                                        PB2.Image = New Bitmap(Me.StartupPath & "/images/" & mFileset.Thumbnail)
                                     End If
 
 
@@ -339,9 +339,9 @@ Public Class mediaMenu
                                     If VideoisNew Then
                                         ' Any failure above falls back to the shared thumbnail
                                         ' that matches the new or old state.
-                                        PB2.Image = New Bitmap(Me.StartupPath & "\images\" & "Thumb.jpg-NEW")
+                                        PB2.Image = New Bitmap(Me.StartupPath & "/images/" & "Thumb.jpg-NEW")
                                     Else
-                                        PB2.Image = New Bitmap(Me.StartupPath & "\images\" & "Thumb.jpg")
+                                        PB2.Image = New Bitmap(Me.StartupPath & "/images/" & "Thumb.jpg")
                                     End If
                                 End Try
 
@@ -403,7 +403,7 @@ Public Class mediaMenu
 
 
                                 Try
-                                    PBDelete.Image = New Bitmap(Me.StartupPath & "\images\del.jpg")
+                                    PBDelete.Image = New Bitmap(Me.StartupPath & "/images/del.jpg")
                                 Catch ex As Exception
 
                                 End Try
@@ -443,7 +443,7 @@ Public Class mediaMenu
                     If mFileGroup.FileSets.GetUpperBound(0) > maxsetsperchannel Then
                         Dim DownArrow As New PictureBox
 
-                        DownArrow.Image = New Bitmap(Me.StartupPath & "\images\navdn.png")
+                        DownArrow.Image = New Bitmap(Me.StartupPath & "/images/navdn.png")
                         ' The headers of the groups after the expanded one are pinned to the
                         ' bottom edge at 18 pixels each, and this arrow sits 14 pixels above them.
                         ' With Height 300, five groups (upper bound 4) and the second one expanded
@@ -481,7 +481,7 @@ Public Class mediaMenu
             Try
                 Dim MM As New PictureBox
 
-                MM.Image = New Bitmap(Me.StartupPath & "\images\mmspacer.jpg")
+                MM.Image = New Bitmap(Me.StartupPath & "/images/mmspacer.jpg")
                 MM.Top = FileGroups.GetUpperBound(0) * 18 + 18
                 MM.SizeMode = PictureBoxSizeMode.StretchImage
                 MM.Width = Me.Width

@@ -58,9 +58,9 @@ Public Class ucExternalBrowserToolbar
 
             ' Images load from the images folder under the startup path; a missing file makes
             ' the Bitmap constructor throw during Load.
-            TB.ToolBarItems(iCounter).NormalBitmap = New Bitmap(Application.StartupPath & "\images\browser_" & str & "_up.png")
-            TB.ToolBarItems(iCounter).MouseDownBitmap = New Bitmap(Application.StartupPath & "\images\browser_" & str & "_dn.png")
-            TB.ToolBarItems(iCounter).MouseOverBitmap = New Bitmap(Application.StartupPath & "\images\browser_" & str & "_ov.png")
+            TB.ToolBarItems(iCounter).NormalBitmap = New Bitmap(Application.StartupPath & "/images/browser_" & str & "_up.png")
+            TB.ToolBarItems(iCounter).MouseDownBitmap = New Bitmap(Application.StartupPath & "/images/browser_" & str & "_dn.png")
+            TB.ToolBarItems(iCounter).MouseOverBitmap = New Bitmap(Application.StartupPath & "/images/browser_" & str & "_ov.png")
             TB.ToolBarItems(iCounter).Top = 0
             TB.ToolBarItems(iCounter).Left = X
             TB.ToolBarItems(iCounter).Width = Width
@@ -98,13 +98,13 @@ Public Class ucExternalBrowserToolbar
             Next
         End If
 
-        picRight.Image = New Bitmap(Application.StartupPath & "\images\browser_right.png")
+        picRight.Image = New Bitmap(Application.StartupPath & "/images/browser_right.png")
         picRight.Height = 81
         picRight.Width = 126
         picRight.Left = Me.Width - picRight.Width
         picRight.Top = 0
 
-        picLeft.Image = New Bitmap(Application.StartupPath & "\images\browser_left.png")
+        picLeft.Image = New Bitmap(Application.StartupPath & "/images/browser_left.png")
         picLeft.Height = 81
         picLeft.Width = 179
         picLeft.Left = 0

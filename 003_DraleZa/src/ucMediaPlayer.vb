@@ -294,21 +294,21 @@ Public Class ucMediaPlayer
         Try
             If ShowFileMissingImage = True Then
 
-                Me.picStartup.Image = New Bitmap(Me.StartupPath + "\images\ContentError.jpg")
+                Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/ContentError.jpg")
             Else
                 ' With 0, 1 or 2 plays recorded the instructions image is shown. From 3 plays on,
                 ' the MediaCenter image is shown.
                 If zz.HowManyVideosPlayedForThisDalriVel(mingroupid, maxgroupid) > 2 Then
 
-                    Me.picStartup.Image = New Bitmap(Me.StartupPath + "\images\MediaCenter.jpg")
+                    Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/MediaCenter.jpg")
                 Else
-                    Me.picStartup.Image = New Bitmap(Me.StartupPath + "\images\picinstructions.jpg")
+                    Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/picinstructions.jpg")
                 End If
             End If
         Catch ex As Exception
             ' Any failure, whether a database error or a missing image, falls back to
             ' MediaCenter.jpg. If that file is missing too, the exception leaves Load.
-            Me.picStartup.Image = New Bitmap(Me.StartupPath + "\images\MediaCenter.jpg")
+            Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/MediaCenter.jpg")
         End Try
         Chaining = True
         Me.picEditChannels.Visible = Me.ShowEditChannels
@@ -484,7 +484,7 @@ skipwaiting:
                         myURL = myASX
                         Try
                             ' Group 405 shows the curtain image. Other sets show an image named
-                            ' after the set, for example 12.jpg, and fall back to mediacenter.jpg.
+                            ' after the set, for example 12.jpg, and fall back to MediaCenter.jpg.
                             If argFS.GroupID = 405 Then
                                 'dsaudiocurtain to fix if dsa set but audio is playing and no media transition at start of audio
 
@@ -493,7 +493,7 @@ skipwaiting:
                                 Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/" & argFS.FileSetID.ToString & ".jpg")
                             End If
                         Catch ex As Exception
-                            Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/mediacenter.jpg")
+                            Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/MediaCenter.jpg")
                         End Try
 
                     Catch ex As Exception

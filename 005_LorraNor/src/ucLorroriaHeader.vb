@@ -43,12 +43,12 @@ Public Class ucLorroriaHeader
         ' buttons are built. ResizeTop checks for that.
         If Globals.MissingRequiredFiles Then Return
 
-        picHelp.Image = New Bitmap(Application.StartupPath & "\images\pichelp.png")
-        picGo.Image = New Bitmap(Application.StartupPath & "\images\picgo.png")
-        picAddressButton.Image = New Bitmap(Application.StartupPath & "\images\picaddress.png")
-        picAddress.Image = New Bitmap(Application.StartupPath & "\images\picbar.png")
-        picUpperLeft.Image = New Bitmap(Application.StartupPath & "\images\picupperleft.png")
-        picDalriVel.Image = New Bitmap(Application.StartupPath & "\images\picdalrivel.png")
+        picHelp.Image = New Bitmap(Application.StartupPath & "/images/pichelp.png")
+        picGo.Image = New Bitmap(Application.StartupPath & "/images/picgo.png")
+        picAddressButton.Image = New Bitmap(Application.StartupPath & "/images/picaddress.png")
+        picAddress.Image = New Bitmap(Application.StartupPath & "/images/picbar.png")
+        picUpperLeft.Image = New Bitmap(Application.StartupPath & "/images/picupperleft.png")
+        picDalriVel.Image = New Bitmap(Application.StartupPath & "/images/picdalrivel.png")
 
         TB = New DraleZa.Toolbar
         ' This gives seven slots, indices 0 to 6. That must match the loop bound below and the
@@ -97,9 +97,9 @@ Public Class ucLorroriaHeader
             End Select
             ' Each button needs three files named from ButtonName, for example "Back-up.png",
             ' "Back-dn.png" and "Back-ov.png".
-            TB.ToolBarItems(i).NormalBitmap = New Bitmap(Application.StartupPath & "\images\" & ButtonName & "-up.png")
-            TB.ToolBarItems(i).MouseDownBitmap = New Bitmap(Application.StartupPath & "\images\" & ButtonName & "-dn.png")
-            TB.ToolBarItems(i).MouseOverBitmap = New Bitmap(Application.StartupPath & "\images\" & ButtonName & "-ov.png")
+            TB.ToolBarItems(i).NormalBitmap = New Bitmap(Application.StartupPath & "/images/" & ButtonName & "-up.png")
+            TB.ToolBarItems(i).MouseDownBitmap = New Bitmap(Application.StartupPath & "/images/" & ButtonName & "-dn.png")
+            TB.ToolBarItems(i).MouseOverBitmap = New Bitmap(Application.StartupPath & "/images/" & ButtonName & "-ov.png")
             TB.ToolBarItems(i).Top = Globals.gToolbarTop
             ' Widths 80,67,67,67,67,67,80 give starting lefts 200,280,347,414,481,548,615.
             ' ResizeTop at the end of Load replaces these.
