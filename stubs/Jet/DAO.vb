@@ -24,7 +24,7 @@ Namespace Global.DAO
             If Path.GetExtension(destination) = "" Then destination &= ".mdb"
             If Not File.Exists(source) Then Throw New COMException("Could not find file '" & SrcName & "'.", &H800A0BD0)
             If File.Exists(destination) Then Throw New COMException("Database already exists.", &H800A0C84)
-            Using connection As New SqliteConnection("Data Source=" & source)
+            Using connection As New SqliteConnection("Data Source=" & source & ";Journal Mode=Wal")
                 connection.Open()
                 Using command As New SqliteCommand("VACUUM INTO ?", connection)
                     command.Parameters.Add(New SqliteParameter With {.Value = destination})

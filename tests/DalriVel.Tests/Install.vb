@@ -15,8 +15,15 @@ Public Class Install
             If Not source.EndsWith(".dsd-wal") AndAlso Not source.EndsWith(".dsd-shm") Then File.Copy(source, target)
         Next
         ' A fresh database from the shipped schema, whatever the build's copy holds.
-        File.Delete(Path.Combine(Binex, "dalrivelEX.dsd"))
-        Sql(File.ReadAllText(Path.Combine(built, "../002_GaltaTo/src/dalrivelEX.sql")))
+        FreshDatabase(Path.Combine(Binex, "dalrivelEX.dsd"))
+    End Sub
+
+    ''' <summary>Makes the database file anew from the schema that ships with the service.</summary>
+    Public Shared Sub FreshDatabase(ByVal database As String)
+        For Each part As String In {"", "-wal", "-shm"}
+            File.Delete(database & part)
+        Next
+        Sql(database, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../002_GaltaTo/src/dalrivelEX.sql")))
     End Sub
 
     ''' <summary>Where the shell and sound stand-ins log the calls of the programs that Run starts.</summary>
@@ -47,8 +54,13 @@ Public Class Install
 
     ''' <summary>Runs SQL on the installed database and returns the first column of each row.</summary>
     Public Function Sql(ByVal text As String) As List(Of Object)
+        Return Sql(Path.Combine(Binex, "dalrivelEX.dsd"), text)
+    End Function
+
+    ''' <summary>Runs SQL on a database file and returns the first column of each row.</summary>
+    Public Shared Function Sql(ByVal database As String, ByVal text As String) As List(Of Object)
         Dim rows As New List(Of Object)
-        Using connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Binex, "dalrivelEX.dsd"))
+        Using connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & database & ";Journal Mode=Wal")
             connection.Open()
             Using command As New Mono.Data.Sqlite.SqliteCommand(text, connection), reader = command.ExecuteReader()
                 While reader.Read()

@@ -1,0 +1,91 @@
+Imports System.Reflection
+Imports GaltaTo.dsv2
+
+''' <summary>
+''' The service's database jobs, through its own DbInterface. As in the service, DbInterface finds
+''' dalrivelex.dsd beside GaltaTo.exe (here the tests' copy), which each test makes anew.
+''' </summary>
+Public Class ServiceDatabaseTests
+
+    Private ReadOnly database As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dalrivelEX.dsd")
+    Private ReadOnly dbi As GaltaTo.DbInterface
+
+    Public Sub New()
+        Install.FreshDatabase(database)
+        ' The service's own start-up maintenance.
+        GetType(GaltaTo.GaltaTo).GetMethod("CMADSDMaintenance", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New GaltaTo.GaltaTo(), Nothing)
+        dbi = New GaltaTo.DbInterface()
+    End Sub
+
+    Private Function Sql(ByVal text As String) As List(Of Object)
+        Return Install.Sql(database, text)
+    End Function
+
+    Private Shared Function ContentFile(ByVal id As Integer, ByVal group As Integer, ByVal order As Integer) As ServerContentFile
+        Return New ServerContentFile With {.ContentID = id, .DownloadGroupID = group, .OrderInGroup = order, .FileName = "Lorroria DalriVel\" & id & ".mpg", .FileSize = 1000, .Playorder = 1, .ExpirationDate = #1/1/2030#}
+    End Function
+
+    <Fact>
+    Public Sub MaintenanceCreatesTheTablesColumnsAndSites()
+        For Each table As String In {"CLICKS", "ERRORS", "DALRIVELTIME", "PLAYFILESET", "AGE", "GENDER", "USERINFO", "GLOBALS"}
+            Assert.Single(Sql("SELECT name FROM sqlite_master WHERE name = '" & table & "'"))
+        Next
+        Assert.Equal(9, Sql("SELECT DalriVelID FROM GLOBALS").Count)
+        Dim columns As List(Of Object) = Sql("SELECT name FROM pragma_table_info('FileSets')")
+        Assert.Contains("NumberofPlays", columns)
+        Assert.Contains("LeaveBehindURL", columns)
+        ' The CLICKS key numbers itself, as Jet's "Int Identity" did.
+        Sql("INSERT INTO CLICKS (DalriVelID, FileSetID) VALUES (44444, 7)")
+        Assert.Equal(New Object() {1L}, Sql("SELECT ClicksID FROM CLICKS").ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ModifyTableFillsOldRowsWithTheColumnDefault()
+        Sql("INSERT INTO FileGroups (GroupID, GroupName) VALUES (1, 'x')")
+        dbi.ModifyTable("FileGroups", "Notes", "TEXT", "ADD")
+        dbi.ModifyTable("FileGroups", "Until", "DATETIME", "ADD")
+        Assert.Equal(New Object() {"NONE"}, Sql("SELECT Notes FROM FileGroups").ToArray())
+        Assert.Equal(New Object() {#1/1/2099#}, Sql("SELECT Until FROM FileGroups").ToArray())
+        dbi.ModifyTable("FileGroups", "Notes", "TEXT", "DELETE")
+        Assert.DoesNotContain("Notes", Sql("SELECT name FROM pragma_table_info('FileGroups')"))
+    End Sub
+
+    <Fact>
+    Public Sub TheCatalogueFillsTheDownloadQueueInOrder()
+        Dim fileSet As New ServerFileSet With {.FileSetID = 7, .GroupID = 401, .SetName = "Set's name", .Thumbnail = "7.jpg", .Description = "", .Priority = 1, .ShouldUpdate = 3, .LeaveBehindImage = "lb.jpg", .LeaveBehindURL = "http://x.example/"}
+        Assert.True(dbi.DBFileSet(fileSet))
+        Assert.True(dbi.DBContentFile(7, ContentFile(71, 2, 1)))
+        Assert.True(dbi.DBContentFile(7, ContentFile(72, 1, 5)))
+
+        Dim first As GaltaTo.FileTransfer.FileItem = dbi.GetNextFile()
+        Assert.Equal(72, first.FileID)
+        Assert.Equal("", first.TempFileName)
+        first.TempFileName = "/tmp/part"
+        dbi.UpdateTempFile(first)
+        Assert.Equal("/tmp/part", dbi.GetNextFile().TempFileName)
+        dbi.UpdateFileStatus(72, GaltaTo.DbInterface.enumFileStatus.Complete)
+        Assert.Equal(71, dbi.GetNextFile().FileID)
+
+        Assert.True(dbi.ShouldUpdate(7, 4))
+        Assert.False(dbi.ShouldUpdate(7, 3))
+        Assert.True(dbi.DeleteFileSetandContentLink(7))
+        Assert.False(dbi.FileSetExists(7))
+        Assert.Empty(Sql("SELECT FileSetID FROM ContentLink"))
+    End Sub
+
+    <Fact>
+    Public Sub TheServerTimeIsStoredAndReadBack()
+        dbi.UpdateCurrentTime(#12/15/2026 8:30:00 PM#)
+        Assert.Equal(#12/15/2026#, dbi.WhatisDalriVelTime())
+    End Sub
+
+    <Fact>
+    Public Sub ChannelsAreAddedThenUpdatedInPlace()
+        dbi.CheckDalriVelChannels(401, "Music Videos", "MusicVideos.jpg", True)
+        dbi.CheckDalriVelChannels(401, "Music Videos", "MusicVideos.jpg", False)
+        Assert.Equal(New Object() {0L}, Sql("SELECT enabled FROM FileGroups WHERE GroupID = 401").ToArray())
+        dbi.CheckDalriVelChannels(402, "D-12 Recording Studio", "d12recordingstudio.jpg", True)
+        Assert.Equal(New Integer() {402}, dbi.GetChannels())
+    End Sub
+
+End Class
