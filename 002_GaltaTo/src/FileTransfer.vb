@@ -261,7 +261,7 @@ Public Class FileTransfer
 
         Dim strBaseDir As String
         Try
-            strBaseDir = Path.GetFullPath(strDescription & "program files\dalrivel\")
+            strBaseDir = Path.GetFullPath(strMyPath & "../")
             strMyDLL = Path.GetFullPath(Path.Combine(strBaseDir, CurFile.FileName))
         Catch
             Return False

@@ -172,7 +172,7 @@ Public Class GaltaTo
 
             timerFileCleanUp.Enabled = True
 
-            'delete old files from \program files\dalrivel directory
+            'delete old files from the content folder (the folder above binex)
             If Testing Then
                 timerFileCleanUp.Interval = 10000
             Else
@@ -650,7 +650,7 @@ Public Class GaltaTo
 
 
     'This sub CLEANS UP FILES IN THE MILEDEX FOLDER EVERY 2 MINUTES OF RUNNING
-    'Purpose of having this code is to collect and delete any old, accumulated unused files in the /program files/dalrivel folder
+    'Purpose of having this code is to collect and delete any old, accumulated unused files in the content folder
     Private Sub TimerFileCleanUp_elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
         CleanUpFilesandDBEntries()
     End Sub
@@ -717,14 +717,10 @@ Public Class GaltaTo
 
         Dim dbi As New DbInterface
         Dim dr As OleDb.OleDbDataReader
-        Dim strDrive As String
-
         Dim m As System.Reflection.Module = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
         Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
 
         Dim strPath As String = m.FullyQualifiedName.Replace(m.Name, "")
-
-        strDrive = strPath.Substring(0, 3)
 
         Try
 
@@ -737,18 +733,18 @@ Public Class GaltaTo
             dr = cmdSelect.ExecuteReader()
 
             ' Get the folder that we are in
-            ' Replace it with program files plus our relative path
+            ' Replace it with the folder above it plus our relative path
             ' delete files that are deleted, to solve the space problem
 
             Dim ExpiredFile As String
             Dim ContentFileCount As Integer = 0
 
             While dr.Read
-                ExpiredFile = strDrive _
-                             & "program files\dalrivel\" _
+                ExpiredFile = strPath _
+                             & "..\" _
                              & dr.GetString(dr.GetOrdinal("FileName"))
 
-                ' path is: [ \program files\dalrivel] + "RAMS\git.mpg"
+                ' path is: [ binex\..] + "RAMS\git.mpg"
                 Try
                     Dim CMAold As New DbInterface
                     CMAold.DeleteContentFileEntry(dr.GetInt32(dr.GetOrdinal("fileid")))

@@ -255,10 +255,9 @@ Public Class DbInterface
         MissingRequiredFiles = False
         While mydr.Read()
             FileName = mydr.GetString(mydr.GetOrdinal("FileName"))
-            ' The path is the drive root of this assembly plus a fixed folder. For example, "C:\"
-            ' & "program files\dalrivel\" & "video\a.wmv" gives "C:\program
-            ' files\dalrivel\video\a.wmv".
-            filestatusstr = cmd_line & "program files\dalrivel\" & FileName
+            ' The path is the folder above this assembly's, where the player plays from. For
+            ' example, "C:\App\bin\" & "..\" & "video\a.wmv" gives "C:\App\video\a.wmv".
+            filestatusstr = curdir & "..\" & FileName
 
             Dim fileinf As New FileInfo(filestatusstr)
 

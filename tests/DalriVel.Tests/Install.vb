@@ -18,6 +18,20 @@ Public Class Install
         FreshDatabase(Path.Combine(Binex, "dalrivelEX.dsd"))
     End Sub
 
+    ''' <summary>The folder above the tests' binex: their content folder, as out/ is the programs'.</summary>
+    Public Shared ReadOnly TestRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".."))
+
+    ''' <summary>
+    ''' Makes the database beside the tests' GaltaTo.exe anew and runs the service's own start-up
+    ''' maintenance on it, as an installed service does; returns its path.
+    ''' </summary>
+    Public Shared Function ServiceDatabase() As String
+        Dim database As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dalrivelEX.dsd")
+        FreshDatabase(database)
+        GetType(GaltaTo.GaltaTo).GetMethod("CMADSDMaintenance", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(New GaltaTo.GaltaTo(), Nothing)
+        Return database
+    End Function
+
     ''' <summary>Makes the database file anew from the schema that ships with the service.</summary>
     Public Shared Sub FreshDatabase(ByVal database As String)
         For Each part As String In {"", "-wal", "-shm"}

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports GaltaTo.dsv2
 
 ''' <summary>
@@ -7,15 +6,8 @@ Imports GaltaTo.dsv2
 ''' </summary>
 Public Class ServiceDatabaseTests
 
-    Private ReadOnly database As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dalrivelEX.dsd")
-    Private ReadOnly dbi As GaltaTo.DbInterface
-
-    Public Sub New()
-        Install.FreshDatabase(database)
-        ' The service's own start-up maintenance.
-        GetType(GaltaTo.GaltaTo).GetMethod("CMADSDMaintenance", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(New GaltaTo.GaltaTo(), Nothing)
-        dbi = New GaltaTo.DbInterface()
-    End Sub
+    Private ReadOnly database As String = Install.ServiceDatabase()
+    Private ReadOnly dbi As New GaltaTo.DbInterface()
 
     Private Function Sql(ByVal text As String) As List(Of Object)
         Return Install.Sql(database, text)
