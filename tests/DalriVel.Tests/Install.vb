@@ -94,6 +94,24 @@ Public Class Install
         Return 0
     End Function
 
+    ''' <summary>Runs this install's service under mono-service, as the service stand-in starts it.</summary>
+    Public Sub StartService()
+        Dim service As String = Path.Combine(Binex, "GaltaTo.exe")
+        Using p As Process = Process.Start(New ProcessStartInfo("mono-service", "-l:" & ServiceLockFile & " -d:""" & Binex & """ """ & service & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    ''' <summary>Waits until the condition holds, for at most the given seconds.</summary>
+    Public Shared Function WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        Do
+            If condition() Then Return True
+            Threading.Thread.Sleep(500)
+        Loop While Date.Now < until
+        Return condition()
+    End Function
+
     ''' <summary>Ends the service that mono-service runs, if it runs.</summary>
     Public Sub StopService()
         Dim id As Integer = ServiceProcess()

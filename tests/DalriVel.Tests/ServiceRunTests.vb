@@ -1,0 +1,80 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' G1 to G5 and G7: the service run as its users run it (mono-service, in an install copy)
+''' against the server stand-in, with its timers in testing mode.
+''' </summary>
+<Collection("Server")>
+Public Class ServiceRunTests
+
+    Private ReadOnly server As ServerFixture
+    Private Const IconKey As String = "CLSID\{112D8FC4-3E15-489c-980F-B73C632E5BE6}\DefaultIcon"
+
+    Public Sub New(ByVal server As ServerFixture)
+        Me.server = server
+    End Sub
+
+    ''' <summary>Sets a registry value for the test and gives back what restores it.</summary>
+    Private Shared Function SetValue(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String, ByVal value As Object) As Action
+        Dim before As Object
+        Using k As RegistryKey = hive.CreateSubKey(key)
+            before = k.GetValue(name)
+            If value Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, value)
+        End Using
+        Return Sub()
+                   Using k As RegistryKey = hive.CreateSubKey(key)
+                       If before Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, before)
+                   End Using
+               End Sub
+    End Function
+
+    ''' <summary>Reads a value afresh: Mono reads the registry's file again only for a key opened anew.</summary>
+    Private Shared Function Value(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String) As Object
+        Using k As RegistryKey = hive.OpenSubKey(key)
+            Return k.GetValue(name)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TheServiceSyncsDownloadsUploadsAndCleansUp()
+        server.AddSet(2, 401, 2, "Lorroria DalriVel\old.mpg", 100, expires:="2000-01-01")
+        Using install As New Install()
+            Dim restore As New List(Of Action) From {
+                SetValue(Registry.CurrentUser, "Software\DalriVel", "Testing", 1),
+                SetValue(Registry.LocalMachine, "Software\DalriVel", "AccumValue", Nothing),
+                SetValue(Registry.ClassesRoot, IconKey, "", "Lorroria DalriVel.exe,1")}
+            Try
+                install.StartService()
+                ' Maintenance makes the tables; then a click and an answer wait for upload.
+                Assert.True(Install.WaitFor(Function() install.Sql("SELECT name FROM sqlite_master WHERE name = 'USERINFO'").Any(), 30))
+                install.Sql("INSERT INTO CLICKS (DalriVelID, FileSetID, ClickDate, FileID) VALUES (44444, 1, '2026-12-01 10:00:00', 1)")
+                install.Sql("INSERT INTO USERINFO (DalriVelID, QuestionID, [Value], Uploaded) VALUES (44444, 3, '1990', 0)")
+
+                Dim welcome As String = Path.Combine(install.Root, "Lorroria DalriVel", "welcome.mpg")
+                Assert.True(Install.WaitFor(Function() install.Sql("SELECT Status FROM ContentFiles WHERE FileID = 1").Contains(4L), 90))
+
+                ' G1: an ID from the server, kept in the registry.
+                Dim id As String = Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue").ToString()
+                Assert.Equal(id, server.Recorded("GetSystemID").Last()(2))
+                ' G2, G3: the set and its file, where the player reads it, and the channel's icon.
+                Assert.Equal(File.ReadAllBytes(Path.Combine(server.Content, "Lorroria DalriVel", "welcome.mpg")), File.ReadAllBytes(welcome))
+                Assert.True(Install.WaitFor(Function() "Lorroria DalriVel.exe,2".Equals(Value(Registry.ClassesRoot, IconKey, "")), 10))
+                ' G5: an expired file is deleted with its row once it is complete; the time is kept.
+                Assert.True(Install.WaitFor(Function() install.Sql("SELECT FileSetID FROM FileSets WHERE FileSetID = 2").Any() AndAlso Not install.Sql("SELECT FileID FROM ContentFiles WHERE FileID = 2").Any(), 60))
+                Assert.False(File.Exists(Path.Combine(install.Root, "Lorroria DalriVel", "old.mpg")))
+                Assert.True(Install.WaitFor(Function() install.Sql("SELECT CurrentTime FROM DALRIVELTIME").Contains(Date.Today), 30))
+                ' G4: the click and the answer reached the server and left the queue.
+                Assert.True(Install.WaitFor(Function() Not install.Sql("SELECT ClicksID FROM CLICKS").Any(), 30))
+                Assert.Contains(server.Recorded("UploadClicks"), Function(f) f(1) = id AndAlso f(2) = "44444")
+                Assert.Contains(server.Recorded("UploadUserInfo"), Function(f) f(1) = "44444" AndAlso f(3) = "1990")
+                Assert.True(Install.WaitFor(Function() install.Sql("SELECT COUNT(*) FROM USERINFO WHERE Uploaded = 1").Contains(1L), 30))
+                ' G7: the check-in.
+                Assert.Contains(server.Recorded("MILEDEXCheckInWithServer"), Function(f) f(2) = id)
+            Finally
+                install.StopService()
+                restore.ForEach(Sub(r) r())
+            End Try
+        End Using
+    End Sub
+
+End Class
