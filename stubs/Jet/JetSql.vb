@@ -36,7 +36,7 @@ Namespace Global.System.Data.OleDb
             Dim top As Match = Regex.Match(s, "^(\s*SELECT\s+(DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
             If top.Success Then s = top.Groups(1).Value & s.Substring(top.Length) & " LIMIT " & top.Groups(3).Value
             ' DELETE FROM(Table): SQLite takes no parentheses there.
-            s = Regex.Replace(s, "^DELETE\s+FROM\s*\(\s*(\w+)\s*\)", "DELETE FROM $1", RegexOptions.IgnoreCase)
+            s = Regex.Replace(s, "^DELETE\s+FROM\s*\(\s*(\w+)\s*\)", "DELETE FROM $1 ", RegexOptions.IgnoreCase)
             If Regex.IsMatch(s, "^(CREATE|ALTER)\s+TABLE\b", RegexOptions.IgnoreCase) Then s = ToSqliteDdl(s)
             If Regex.IsMatch(s, "^UPDATE\s+.*\bJOIN\b.*\bSET\b", RegexOptions.IgnoreCase Or RegexOptions.Singleline) Then s = ToSqliteJoinedUpdate(s)
             Return s

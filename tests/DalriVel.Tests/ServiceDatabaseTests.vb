@@ -80,4 +80,26 @@ Public Class ServiceDatabaseTests
         Assert.Equal(New Integer() {402}, dbi.GetChannels())
     End Sub
 
+    <Fact>
+    Public Sub AnInstalledSiteKeepsItsChannelsAndARemovedOneLosesThemWithTheirContent()
+        Dim siteFolder As String = Path.Combine(Install.TestRoot, "Lorroria DalriVel")
+        Dim prepare As Reflection.MethodInfo = GetType(GaltaTo.GaltaTo).GetMethod("PrePareLorraNor", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Directory.CreateDirectory(siteFolder)
+        File.WriteAllText(Path.Combine(siteFolder, "Lorroria DalriVel.exe"), "")
+        Try
+            prepare.Invoke(New GaltaTo.GaltaTo(), Nothing)
+            Assert.Equal(New Object() {401L, 402L, 403L, 404L, 405L, 406L, 495L, 499L}, Sql("SELECT GroupID FROM FileGroups ORDER BY GroupID").ToArray())
+
+            Sql("INSERT INTO FileSets (FileSetID, GroupID) VALUES (5, 402)")
+            Sql("INSERT INTO ContentFiles (FileID, FileName) VALUES (51, 'x')")
+            Sql("INSERT INTO ContentLink (FileSetID, ContentFileID) VALUES (5, 51)")
+            File.Delete(Path.Combine(siteFolder, "Lorroria DalriVel.exe"))
+            prepare.Invoke(New GaltaTo.GaltaTo(), Nothing)
+            Assert.Empty(Sql("SELECT GroupID FROM FileGroups"))
+            Assert.Empty(Sql("SELECT FileID FROM ContentFiles UNION SELECT FileSetID FROM FileSets UNION SELECT FileSetID FROM ContentLink"))
+        Finally
+            Directory.Delete(siteFolder, True)
+        End Try
+    End Sub
+
 End Class
