@@ -60,8 +60,13 @@ Public Class PlayerDatabaseTests
 
     <Fact>
     Public Sub ClicksAndAnswersAreKeptForUpload()
-        db.AddClick(44444, 21, 2)
-        Assert.Equal(New Object() {2L}, Sql("SELECT FileSetID FROM CLICKS WHERE DalriVelID = 44444 AND FileID = 21").ToArray())
+        AddSet(2, 401, 21, "a.mpg", 4, 1)
+        AddSet(2, 401, 22, "b.mpg", 4, 2)
+        AddSet(2, 401, 23, "thumb.jpg", 4, 0)
+        db.AddClicktoDB(2, 44444, Now)
+        ' A click row for each file that plays, and the set marked played.
+        Assert.Equal(New Object() {21, 22}, Sql("SELECT FileID FROM CLICKS WHERE DalriVelID = 44444 AND FileSetID = 2 ORDER BY FileID").ToArray())
+        Assert.Equal(New Object() {1}, Sql("SELECT NumberofPlays FROM FileSets WHERE FileSetID = 2").ToArray())
 
         db.AddUserInfo(44444, 1, "M")
         db.AddUserInfo(44444, 1, "F")
