@@ -36,4 +36,30 @@ Public Class UpdaterTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFailedCopyDoesNotStopTheOtherSteps()
+        Using install As New Install()
+            Dim alert As String = Path.Combine(install.Binex, "DalriVelAlert.exe")
+            Dim service As String = Path.Combine(install.Binex, "GaltaTo.exe")
+            Dim newAlert As Byte() = File.ReadAllBytes(alert).Concat({CByte(7)}).ToArray()
+            Dim oldService As Byte() = File.ReadAllBytes(service)
+            ' There is no GaltaTo.tmp, so replacing the service fails.
+            File.WriteAllBytes(Path.Combine(install.Binex, "DalriVelAlert.tmp"), newAlert)
+            Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(ServiceKey)
+                key.SetValue("ImagePath", service)
+            End Using
+            Try
+                Assert.Equal(0, install.Run(Path.Combine(install.Binex, "DalriVelRNA.exe")))
+                Assert.Equal(oldService, File.ReadAllBytes(service))
+                Assert.Equal(newAlert, File.ReadAllBytes(alert))
+                Assert.NotEmpty(install.Running("DalriVelAlert"))
+                Assert.NotEqual(0, Install.ServiceProcess())
+            Finally
+                install.StopService()
+                install.Run(Path.Combine(install.Binex, "KillProcess.exe"), 30, "DalriVelAlert")
+                Registry.LocalMachine.DeleteSubKeyTree(ServiceKey, False)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -119,6 +119,25 @@ namespace DalrivelAlert.Tests
 		}
 
 		[Fact]
+		public void ASecondCopyExitsAtOnce()
+		{
+			// Started as README starts it, through the launcher named after it.
+			string binex = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../out/binex"));
+			var start = new System.Diagnostics.ProcessStartInfo(Path.Combine(binex, "DalriVelAlert"), "DalriVelAlert.exe") { WorkingDirectory = binex, UseShellExecute = false };
+			using (var first = System.Diagnostics.Process.Start(start))
+			{
+				try
+				{
+					System.Threading.Thread.Sleep(3000);
+					using (var second = System.Diagnostics.Process.Start(start))
+						Assert.True(second.WaitForExit(15000));
+					Assert.False(first.HasExited);
+				}
+				finally { first.Kill(); }
+			}
+		}
+
+		[Fact]
 		public void StartLogsAMissingSoundAndDeletesTheDsaFile()
 		{
 			string sound = Path.Combine(folder, "missing.wav");
