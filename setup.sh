@@ -5,7 +5,7 @@ set -euo pipefail
 export DEBIAN_FRONTEND=noninteractive
 apt-get update -qq
 apt-get install -y -qq mono-complete xvfb xauth sqlite3 libmono-sqlite4.0-cil gcc \
-  mono-fastcgi-server4 nginx-light curl > /dev/null
+  mono-fastcgi-server4 nginx-light curl xdotool imagemagick > /dev/null
 # The alert poller reads its folder from the registry; the default is a Windows path.
 csharp -e 'using (var key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\DalriVel")) key.SetValue("GlobalAlertPollingDirectory", "'"$PWD"'/out/binex");'
 # The installed site's desktop icon, whose index the service and the player change.

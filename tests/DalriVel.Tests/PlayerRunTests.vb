@@ -1,0 +1,55 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' P1, P3, P4 and P5: the player run as README starts it, in an install copy whose database the
+''' service's maintenance made, with one downloaded video in channel 401 (player-session.sh).
+''' </summary>
+Public Class PlayerRunTests
+
+    Private Const UserKey As String = "Software\DalriVel\44444"
+
+    <Fact>
+    Public Sub ThePlayerShowsTheChannelPlaysAVideoAndRunsOnce()
+        Using install As New Install()
+            ' The service's database, with a set whose file was downloaded.
+            Dim database As String = Path.Combine(install.Binex, "dalrivelEX.dsd")
+            File.Delete(database)
+            Install.Sql(Install.ServiceDatabase(), "VACUUM INTO '" & database & "'")
+            install.Sql("INSERT INTO FileSets (FileSetID, GroupID, Name, Thumbnail, ShouldUpdate, NumberofPlays, LeaveBehindImage, LeaveBehindURL) VALUES (1, 401, 'Clip', '1.jpg', 1, 0, 'NONE', 'NONE')")
+            install.Sql("INSERT INTO ContentFiles (FileID, FileName, Status) VALUES (1, 'Lorroria DalriVel\clip.mpg', 4)")
+            install.Sql("INSERT INTO ContentLink (FileSetID, ContentFileID, PlayOrder, AllowControls) VALUES (1, 1, 1, 1)")
+            File.WriteAllText(Path.Combine(install.Root, "Lorroria DalriVel", "clip.mpg"), "video")
+            ' A registered user whose age was checked, on the fifth start.
+            Dim saved As New Dictionary(Of String, Object)
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(UserKey)
+                For Each name As String In {"Registered", "MA", "OpenCount"}
+                    saved(name) = key.GetValue(name)
+                Next
+                key.SetValue("Registered", 1)
+                key.SetValue("MA", 30)
+                key.SetValue("OpenCount", 5)
+            End Using
+            Try
+                Using session As Process = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "player-session.sh") & """ """ & install.Root & """") With {.UseShellExecute = False})
+                    Assert.True(session.WaitForExit(120000))
+                End Using
+
+                Assert.Equal(New Object() {1}, install.Sql("SELECT FileID FROM CLICKS WHERE DalriVelID = 44444 AND FileSetID = 1").ToArray())
+                Assert.Equal(New Object() {1}, install.Sql("SELECT NumberofPlays FROM FileSets WHERE FileSetID = 1").ToArray())
+                Assert.NotEmpty(install.Sql("SELECT PlayID FROM PLAYFILESET WHERE FileSetID = 1"))
+                Assert.Equal(New Object() {401L, 402L, 403L, 404L, 495L, 499L}, install.Sql("SELECT GroupID FROM FileGroups ORDER BY GroupID").ToArray())
+                Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(UserKey)
+                    Assert.Equal("6", key.GetValue("OpenCount").ToString())
+                End Using
+                Assert.Equal("second copy exited", File.ReadAllText(Path.Combine(install.Root, "second.txt")).Trim())
+            Finally
+                Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(UserKey)
+                    For Each pair In saved
+                        If pair.Value Is Nothing Then key.DeleteValue(pair.Key, False) Else key.SetValue(pair.Key, pair.Value)
+                    Next
+                End Using
+            End Try
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,22 @@
+#!/usr/bin/env bash
+# Runs the player of an install (its launcher, as README starts it) on a 1280x1024 Xvfb screen and
+# acts as a person would: opens the first channel, clicks the first video, then starts a second
+# copy and answers its message. Screenshots go to the install folder.
+#   player-session.sh INSTALL_ROOT
+set -u
+cd "$1/Lorroria DalriVel"
+xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '
+  "./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../player.log 2>&1 &
+  player=$!
+  sleep 12
+  import -window root ../started.png
+  xdotool mousemove 330 378 click 1; sleep 2
+  xdotool mousemove 305 423 click 1; sleep 3
+  import -window root ../played.png
+  "./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../second.log 2>&1 &
+  second=$!
+  sleep 8; import -window root ../second.png; xdotool mousemove 640 514 click 1
+  for _ in $(seq 20); do kill -0 $second 2> /dev/null || break; sleep 1; done
+  kill -0 $second 2> /dev/null && echo "second copy still running" > ../second.txt || echo "second copy exited" > ../second.txt
+  kill $player
+'
