@@ -134,6 +134,20 @@ Public Class Install
         Return found
     End Function
 
+    ''' <summary>Sets a registry value for the test and gives back what restores it.</summary>
+    Public Shared Function SetValue(ByVal hive As Microsoft.Win32.RegistryKey, ByVal key As String, ByVal name As String, ByVal value As Object) As Action
+        Dim before As Object
+        Using k As Microsoft.Win32.RegistryKey = hive.CreateSubKey(key)
+            before = k.GetValue(name)
+            If value Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, value)
+        End Using
+        Return Sub()
+                   Using k As Microsoft.Win32.RegistryKey = hive.CreateSubKey(key)
+                       If before Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, before)
+                   End Using
+               End Sub
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Root, True)
     End Sub

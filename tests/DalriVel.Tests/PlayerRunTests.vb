@@ -20,15 +20,7 @@ Public Class PlayerRunTests
             install.Sql("INSERT INTO ContentLink (FileSetID, ContentFileID, PlayOrder, AllowControls) VALUES (1, 1, 1, 1)")
             File.WriteAllText(Path.Combine(install.Root, "Lorroria DalriVel", "clip.mpg"), "video")
             ' A registered user whose age was checked, on the fifth start.
-            Dim saved As New Dictionary(Of String, Object)
-            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(UserKey)
-                For Each name As String In {"Registered", "MA", "OpenCount"}
-                    saved(name) = key.GetValue(name)
-                Next
-                key.SetValue("Registered", 1)
-                key.SetValue("MA", 30)
-                key.SetValue("OpenCount", 5)
-            End Using
+            Dim restore As New List(Of Action) From {Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1), Install.SetValue(Registry.CurrentUser, UserKey, "MA", 30), Install.SetValue(Registry.CurrentUser, UserKey, "OpenCount", 5)}
             Try
                 Using session As Process = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "player-session.sh") & """ """ & install.Root & """") With {.UseShellExecute = False})
                     Assert.True(session.WaitForExit(120000))
@@ -43,11 +35,7 @@ Public Class PlayerRunTests
                 End Using
                 Assert.Equal("second copy exited", File.ReadAllText(Path.Combine(install.Root, "second.txt")).Trim())
             Finally
-                Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(UserKey)
-                    For Each pair In saved
-                        If pair.Value Is Nothing Then key.DeleteValue(pair.Key, False) Else key.SetValue(pair.Key, pair.Value)
-                    Next
-                End Using
+                restore.ForEach(Sub(r) r())
             End Try
         End Using
     End Sub

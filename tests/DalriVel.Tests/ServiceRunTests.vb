@@ -14,20 +14,6 @@ Public Class ServiceRunTests
         Me.server = server
     End Sub
 
-    ''' <summary>Sets a registry value for the test and gives back what restores it.</summary>
-    Private Shared Function SetValue(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String, ByVal value As Object) As Action
-        Dim before As Object
-        Using k As RegistryKey = hive.CreateSubKey(key)
-            before = k.GetValue(name)
-            If value Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, value)
-        End Using
-        Return Sub()
-                   Using k As RegistryKey = hive.CreateSubKey(key)
-                       If before Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, before)
-                   End Using
-               End Sub
-    End Function
-
     ''' <summary>Reads a value afresh: Mono reads the registry's file again only for a key opened anew.</summary>
     Private Shared Function Value(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String) As Object
         Using k As RegistryKey = hive.OpenSubKey(key)
@@ -40,9 +26,9 @@ Public Class ServiceRunTests
         server.AddSet(2, 401, 2, "Lorroria DalriVel\old.mpg", 100, expires:="2000-01-01")
         Using install As New Install()
             Dim restore As New List(Of Action) From {
-                SetValue(Registry.CurrentUser, "Software\DalriVel", "Testing", 1),
-                SetValue(Registry.LocalMachine, "Software\DalriVel", "AccumValue", Nothing),
-                SetValue(Registry.ClassesRoot, IconKey, "", "Lorroria DalriVel.exe,1")}
+                Install.SetValue(Registry.CurrentUser, "Software\DalriVel", "Testing", 1),
+                Install.SetValue(Registry.LocalMachine, "Software\DalriVel", "AccumValue", Nothing),
+                Install.SetValue(Registry.ClassesRoot, IconKey, "", "Lorroria DalriVel.exe,1")}
             Try
                 install.StartService()
                 ' Maintenance makes the tables; then a click and an answer wait for upload.
