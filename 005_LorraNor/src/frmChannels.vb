@@ -101,6 +101,9 @@ Public Class frmChannels
         SetChannel(301, CInt(IIf(chkChannel1.Checked = True, 1, 0)))
         SetChannel(302, CInt(IIf(chkChannel2.Checked = True, 1, 0)))
         SetChannel(303, CInt(IIf(chkChannel3.Checked = True, 1, 0)))
+        SetChannel(206, CInt(IIf(chkChannel4.Checked = True, 1, 0)))
+        SetChannel(207, CInt(IIf(chkChannel5.Checked = True, 1, 0)))
+        SetChannel(208, CInt(IIf(chkChannel6.Checked = True, 1, 0)))
 
         ' This must run after the SetChannel calls because it reads the flags they have just
         ' written.

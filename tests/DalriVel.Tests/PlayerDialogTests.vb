@@ -1,0 +1,53 @@
+Imports Microsoft.Win32
+
+''' <summary>P10 and P13: the options dialog and the player's own channel dialog, shown and used.</summary>
+Public Class PlayerDialogTests
+
+    Private ReadOnly database As String = Install.ServiceDatabase()
+    Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & Install.TestRoot & "/Lorroria DalriVel\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
+
+    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal test As Func(Of T, Boolean)) As T
+        Return AllControls(form).OfType(Of T)().First(test)
+    End Function
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    <Fact>
+    Public Sub TheAudioAlertBoxReadsAndWritesAlertEnabled()
+        Dim restore As Action = Install.SetValue(Registry.CurrentUser, "Software\DalriVel\44444", "AlertEnabled", 0)
+        Try
+            Using options As New DraleZa.frmOptions(connection, 401, 498, Color.Black, Color.White, 44444)
+                options.Show()
+                Dim alert As CheckBox = Find(Of CheckBox)(options, Function(c) c.Text = "Audio Alert")
+                Assert.False(alert.Checked)
+                alert.Checked = True
+                Find(Of Button)(options, Function(b) b.Name = "cmdSet").PerformClick()
+            End Using
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\DalriVel\44444")
+                Assert.Equal(1, key.GetValue("AlertEnabled"))
+            End Using
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThePlayersChannelDialogShowsAndSavesItsSixChannels()
+        Install.Sql(database, "INSERT INTO FileGroups (GroupID, GroupName, enabled) VALUES (301, 'a', 1), (302, 'b', 0), (303, 'c', 0), (206, 'd', 1), (207, 'e', 0), (208, 'f', 0)")
+        GetType(LorraNor.frmChannels).Assembly.GetType("LorraNor.Globals").GetField("gConnectionString").SetValue(Nothing, connection)
+        Using dialog As New LorraNor.frmChannels()
+            dialog.Show()
+            Dim box As Func(Of Integer, CheckBox) = Function(i) Find(Of CheckBox)(dialog, Function(c) c.Name = "chkChannel" & i)
+            Assert.Equal({True, False, False, True, False, False}, Enumerable.Range(1, 6).Select(Function(i) box(i).Checked))
+            box(2).Checked = True
+            box(4).Checked = False
+            box(6).Checked = True
+            Find(Of Button)(dialog, Function(b) b.Name = "cmdSet").PerformClick()
+        End Using
+        ' In the boxes' order: 301, 302, 303, 206, 207, 208.
+        Assert.Equal(New Object() {1L, 1L, 0L, 0L, 0L, 1L}, Install.Sql(database, "SELECT enabled FROM FileGroups WHERE GroupID IN (301, 302, 303, 206, 207, 208) ORDER BY GroupID < 300, GroupID").ToArray())
+    End Sub
+
+End Class
