@@ -50,4 +50,29 @@ Public Class PlayerDialogTests
         Assert.Equal(New Object() {1L, 1L, 0L, 0L, 0L, 1L}, Install.Sql(database, "SELECT enabled FROM FileGroups WHERE GroupID IN (301, 302, 303, 206, 207, 208) ORDER BY GroupID < 300, GroupID").ToArray())
     End Sub
 
+    <Fact>
+    Public Sub RegistrationStoresTheAnswersForUploadAndMarksTheUserRegistered()
+        Dim restore As New List(Of Action) From {
+            Install.SetValue(Registry.LocalMachine, "Software\DalriVel", "AccumValue", "7"),
+            Install.SetValue(Registry.CurrentUser, "Software\DalriVel\44444", "Registered", 0)}
+        Try
+            Using player As New DraleZa.ucMediaPlayer(AppDomain.CurrentDomain.BaseDirectory, connection, "44444.dsa", 401, 498, 3, Color.Black, Color.Black, Color.White, True, True, True, 44444, Color.Black, Color.Red),
+                  registration As New DraleZa.frmUserInfo(44444) With {.CallingControl = player}
+                registration.Show()
+                Find(Of RadioButton)(registration, Function(r) r.Name = "RadioFemale").Checked = True
+                Find(Of ComboBox)(registration, Function(c) c.Name = "cmbMonth").SelectedIndex = 5
+                Dim year As ComboBox = Find(Of ComboBox)(registration, Function(c) c.Name = "cmbYear")
+                year.SelectedItem = year.Items.Cast(Of Object)().First(Function(y) y.ToString() = "1990")
+                Find(Of Button)(registration, Function(b) b.Name = "butSubmit").PerformClick()
+            End Using
+            ' Female is answer 1; months count from 1.
+            Assert.Equal(New Object() {"1", "6", "1990"}, Install.Sql(database, "SELECT [Value] FROM USERINFO WHERE DalriVelID = 44444 AND Uploaded = 0 ORDER BY QuestionID").ToArray())
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\DalriVel\44444")
+                Assert.Equal(1, key.GetValue("Registered"))
+            End Using
+        Finally
+            restore.ForEach(Sub(r) r())
+        End Try
+    End Sub
+
 End Class
