@@ -39,7 +39,14 @@ Namespace AxSHDocVw
             If position < history.Count - 1 Then history.RemoveRange(position + 1, history.Count - position - 1)
             history.Add(URL)
             position = history.Count - 1
-            RaiseEvent NavigateComplete2(Me, New DWebBrowserEvents2_NavigateComplete2Event(Me, URL))
+            Completed(URL)
+        End Sub
+
+        ' As in the real control, a navigation completes after the call that started it returns
+        ' (here at once, on the UI thread); before the control has a window, within the call.
+        Private Sub Completed(ByVal URL As String)
+            Dim raise As Action = Sub() RaiseEvent NavigateComplete2(Me, New DWebBrowserEvents2_NavigateComplete2Event(Me, URL))
+            If IsHandleCreated Then BeginInvoke(raise) Else raise()
         End Sub
 
         Public Sub GoBack()
@@ -56,7 +63,7 @@ Namespace AxSHDocVw
                 Throw New COMException("Unspecified error", &H80004005)
             End If
             position += steps
-            RaiseEvent NavigateComplete2(Me, New DWebBrowserEvents2_NavigateComplete2Event(Me, history(position)))
+            Completed(history(position))
         End Sub
 
         ' Navigation completes at once here, so there is never a load to stop.

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' P1, P3, P4 and P5: the player run as README starts it, in an install copy whose database the
+''' P1 to P5: the player run as README starts it, in an install copy whose database the
 ''' service's maintenance made, with one downloaded video in channel 401 (player-session.sh).
 ''' </summary>
 Public Class PlayerRunTests
@@ -34,6 +34,14 @@ Public Class PlayerRunTests
                     Assert.Equal("6", key.GetValue("OpenCount").ToString())
                 End Using
                 Assert.Equal("second copy exited", File.ReadAllText(Path.Combine(install.Root, "second.txt")).Trim())
+                ' P2: an address shows the browser over the channel menu; Home brings the player back.
+                Dim menuPoint As Func(Of String, Color) = Function(shot)
+                                                              Using picture As New Bitmap(Path.Combine(install.Root, shot))
+                                                                  Return picture.GetPixel(313, 378)
+                                                              End Using
+                                                          End Function
+                Assert.Equal(Color.Black.ToArgb(), menuPoint("browsed.png").ToArgb())
+                Assert.NotEqual(Color.Black.ToArgb(), menuPoint("home.png").ToArgb())
             Finally
                 restore.ForEach(Sub(r) r())
             End Try
