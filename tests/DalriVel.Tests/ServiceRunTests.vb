@@ -40,6 +40,8 @@ Public Class ServiceRunTests
                 Assert.True(Install.WaitFor(Function() install.Sql("SELECT Status FROM ContentFiles WHERE FileID = 1").Contains(4L), 90))
 
                 ' G1: an ID from the server, kept in the registry.
+                ' (The service leaves the key open; Mono writes it to its file a few seconds later.)
+                Assert.True(Install.WaitFor(Function() Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue") IsNot Nothing, 15))
                 Dim id As String = Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue").ToString()
                 Assert.Equal(id, server.Recorded("GetSystemID").Last()(2))
                 ' G2, G3: the set and its file, where the player reads it, and the channel's icon.
