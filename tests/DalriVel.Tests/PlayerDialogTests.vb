@@ -75,4 +75,23 @@ Public Class PlayerDialogTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheLibrarysOtherScreensOpen()
+        Using host As New Form()
+            Dim archive As New DraleZa.ucVideoArchive(connection), survey As New DraleZa.ucSurvey(connection), web As New DraleZa.ucWebBrowser()
+            host.Controls.AddRange({archive, survey, web})
+            host.Show()
+            Dim tree As TreeView = AllControls(archive).OfType(Of TreeView)().Single()
+            Assert.Equal({"Dana", "PAT", "PAT1", "PAT2"}, {tree.Nodes(0).Text}.Concat(tree.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text)))
+            Assert.Contains(AllControls(survey), Function(c) c.Text = "DalriVel Survey")
+            Assert.Single(AllControls(web).OfType(Of AxSHDocVw.AxWebBrowser)())
+        End Using
+        For Each screen As Form In {New DraleZa.frmPassword(), New DraleZa.Videos(), New DraleZa.SendtoFriend()}
+            Using screen
+                screen.Show()
+                Assert.True(screen.Visible)
+            End Using
+        Next
+    End Sub
+
 End Class
