@@ -148,6 +148,11 @@ Public Class Install
                End Sub
     End Function
 
+    ''' <summary>A control's controls, and theirs, in order.</summary>
+    Public Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Root, True)
     End Sub

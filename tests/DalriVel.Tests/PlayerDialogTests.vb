@@ -7,11 +7,7 @@ Public Class PlayerDialogTests
     Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & Install.TestRoot & "/Lorroria DalriVel\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
 
     Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal test As Func(Of T, Boolean)) As T
-        Return AllControls(form).OfType(Of T)().First(test)
-    End Function
-
-    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+        Return Install.AllControls(form).OfType(Of T)().First(test)
     End Function
 
     <Fact>
@@ -81,10 +77,10 @@ Public Class PlayerDialogTests
             Dim archive As New DraleZa.ucVideoArchive(connection), survey As New DraleZa.ucSurvey(connection), web As New DraleZa.ucWebBrowser()
             host.Controls.AddRange({archive, survey, web})
             host.Show()
-            Dim tree As TreeView = AllControls(archive).OfType(Of TreeView)().Single()
+            Dim tree As TreeView = Install.AllControls(archive).OfType(Of TreeView)().Single()
             Assert.Equal({"Dana", "PAT", "PAT1", "PAT2"}, {tree.Nodes(0).Text}.Concat(tree.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text)))
-            Assert.Contains(AllControls(survey), Function(c) c.Text = "DalriVel Survey")
-            Assert.Single(AllControls(web).OfType(Of AxSHDocVw.AxWebBrowser)())
+            Assert.Contains(Install.AllControls(survey), Function(c) c.Text = "DalriVel Survey")
+            Assert.Single(Install.AllControls(web).OfType(Of AxSHDocVw.AxWebBrowser)())
         End Using
         For Each screen As Form In {New DraleZa.frmPassword(), New DraleZa.Videos(), New DraleZa.SendtoFriend()}
             Using screen

@@ -19,10 +19,6 @@ Public Class PlayerServerTests
         Return New DraleZa.ucMediaPlayer(startup, connection, "44444.dsa", 401, 498, 3, Color.Black, Color.Black, Color.White, True, True, True, 44444, Color.Black, Color.Red)
     End Function
 
-    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
     <Fact>
     Public Sub TheAgeIsCheckedWithTheServerAndKept()
         Dim restore As New List(Of Action) From {
@@ -57,12 +53,12 @@ Public Class PlayerServerTests
             host.Show()
             Using dialog As New DraleZa.frmChannels(connection, 401, 498, Color.Black, Color.White) With {.TargetMediaPlayer = player}
                 dialog.Show()
-                Dim boxes As List(Of CheckBox) = AllControls(dialog).OfType(Of CheckBox)().ToList()
+                Dim boxes As List(Of CheckBox) = Install.AllControls(dialog).OfType(Of CheckBox)().ToList()
                 Assert.Equal({"Music Videos", "Studio"}, boxes.Select(Function(b) b.Text))
                 Assert.Equal({True, False}, boxes.Select(Function(b) b.Checked))
                 boxes(0).Checked = False
                 boxes(1).Checked = True
-                AllControls(dialog).OfType(Of Button)().First(Function(b) b.Name = "cmdSet").PerformClick()
+                Install.AllControls(dialog).OfType(Of Button)().First(Function(b) b.Name = "cmdSet").PerformClick()
             End Using
         End Using
         restore.ForEach(Sub(r) r())
