@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' P1 to P5: the player run as README starts it, in an install copy whose database the
+''' P1 to P5, P8 and P12: the player run as README starts it, in an install copy whose database the
 ''' service's maintenance made, with one downloaded video in channel 401 (player-session.sh).
 ''' </summary>
 Public Class PlayerRunTests
@@ -42,6 +42,12 @@ Public Class PlayerRunTests
                                                           End Function
                 Assert.Equal(Color.Black.ToArgb(), menuPoint("browsed.png").ToArgb())
                 Assert.NotEqual(Color.Black.ToArgb(), menuPoint("home.png").ToArgb())
+                ' P8: after Yes the video is gone: its set leaves the channel, with its links and file.
+                Assert.Equal(New Object() {-1L}, install.Sql("SELECT GroupID FROM FileSets WHERE FileSetID = 1").ToArray())
+                Assert.Empty(install.Sql("SELECT ContentFileID FROM ContentLink WHERE FileSetID = 1"))
+                Assert.False(File.Exists(Path.Combine(install.Root, "Lorroria DalriVel", "clip.mpg")))
+                ' P12: Web opens the external browser window.
+                Assert.NotEmpty(File.ReadAllText(Path.Combine(install.Root, "web.txt")).Trim())
             Finally
                 restore.ForEach(Sub(r) r())
             End Try

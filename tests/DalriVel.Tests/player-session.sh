@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Runs the player of an install (its launcher, as README starts it) on a 1280x1024 Xvfb screen and
 # acts as a person would: opens the first channel, clicks the first video, starts a second copy
-# and answers its message, types an address and Enter, then clicks Home. Screenshots go to the
-# install folder.
+# and answers its message, deletes the video (Yes), types an address and Enter, clicks Home, then
+# Web. Screenshots and what was seen go to the install folder.
 #   player-session.sh INSTALL_ROOT
 set -u
 cd "$1/Lorroria DalriVel"
@@ -19,9 +19,14 @@ xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '
   sleep 8; import -window root ../second.png; xdotool mousemove 640 514 click 1
   for _ in $(seq 20); do kill -0 $second 2> /dev/null || break; sleep 1; done
   kill -0 $second 2> /dev/null && echo "second copy still running" > ../second.txt || echo "second copy exited" > ../second.txt
+  xdotool mousemove 436 406 click 1; sleep 3
+  import -window root ../delete.png
+  xdotool mousemove 594 514 click 1; sleep 3
   xdotool mousemove 648 306 click 1; sleep 1; xdotool type "http://example.test/"; xdotool key Return; sleep 2
   import -window root ../browsed.png
   xdotool mousemove 801 224 click 1; sleep 2
   import -window root ../home.png
+  xdotool mousemove 868 224 click 1; sleep 3
+  xdotool search --onlyvisible --name "DalriVel Browser" > ../web.txt
   kill $player
 '
