@@ -65,6 +65,11 @@ Public Class PlayerControlTests
             Assert.False(player.Visible)
             Assert.True(Part(mp, "picStartup").Visible)
             Assert.NotSame(before, Part(mp, "picStartup").Image)
+            ' P7: clicking the picture opens its link in the external browser.
+            Click(mp, "picStartup_Click")
+            Dim opened As DraleZa.frmExternalBrowser = Application.OpenForms.OfType(Of DraleZa.frmExternalBrowser)().Single()
+            Assert.Equal("http://leave.example/", opened.StartPage)
+            opened.Close()
         End Using
         restore.ForEach(Sub(r) r())
     End Sub

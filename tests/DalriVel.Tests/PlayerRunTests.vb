@@ -7,24 +7,60 @@ Imports Microsoft.Win32
 Public Class PlayerRunTests
 
     Private Const UserKey As String = "Software\DalriVel\44444"
+    Private Const IconKey As String = "CLSID\{112D8FC4-3E15-489c-980F-B73C632E5BE6}\DefaultIcon"
+
+    Private Shared Sub RunSession(ByVal install As Install, Optional ByVal mode As String = "")
+        Using session As Process = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "player-session.sh") & """ """ & install.Root & """ " & mode) With {.UseShellExecute = False})
+            Assert.True(session.WaitForExit(120000))
+        End Using
+    End Sub
+
+    Private Shared Function PixelAt(ByVal install As Install, ByVal shot As String, ByVal x As Integer, ByVal y As Integer) As Integer
+        Using picture As New Bitmap(Path.Combine(install.Root, shot))
+            Return picture.GetPixel(x, y).ToArgb()
+        End Using
+    End Function
+
+    ''' <summary>The service's database in the install, made by its maintenance.</summary>
+    Private Shared Sub ServiceDatabase(ByVal install As Install)
+        Dim database As String = Path.Combine(install.Binex, "dalrivelEX.dsd")
+        File.Delete(database)
+        Install.Sql(Install.ServiceDatabase(), "VACUUM INTO '" & database & "'")
+    End Sub
+
+    <Fact>
+    Public Sub MissingRequiredFilesShowTheirPictureInsteadOfThePlayer()
+        Using install As New Install()
+            ServiceDatabase(install)
+            install.Sql("INSERT INTO FileSets (FileSetID, GroupID, Name) VALUES (9, 499, 'Required')")
+            install.Sql("INSERT INTO ContentFiles (FileID, FileName, Status) VALUES (9, 'Lorroria DalriVel\required.jpg', 4)")
+            install.Sql("INSERT INTO ContentLink (FileSetID, ContentFileID, PlayOrder) VALUES (9, 9, 0)")
+            Dim restore As Action = Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1)
+            Try
+                RunSession(install, "look")
+            Finally
+                restore()
+            End Try
+            ' No header: where its white band is, the picture covers the window.
+            Assert.NotEqual(Color.White.ToArgb(), PixelAt(install, "started.png", 300, 240))
+            Assert.Equal(New Object() {0L}, install.Sql("SELECT Status FROM ContentFiles WHERE FileID = 9").ToArray())
+        End Using
+    End Sub
 
     <Fact>
     Public Sub ThePlayerShowsTheChannelPlaysAVideoAndRunsOnce()
         Using install As New Install()
             ' The service's database, with a set whose file was downloaded.
-            Dim database As String = Path.Combine(install.Binex, "dalrivelEX.dsd")
-            File.Delete(database)
-            Install.Sql(Install.ServiceDatabase(), "VACUUM INTO '" & database & "'")
+            ServiceDatabase(install)
             install.Sql("INSERT INTO FileSets (FileSetID, GroupID, Name, Thumbnail, ShouldUpdate, NumberofPlays, LeaveBehindImage, LeaveBehindURL) VALUES (1, 401, 'Clip', '1.jpg', 1, 0, 'NONE', 'NONE')")
             install.Sql("INSERT INTO ContentFiles (FileID, FileName, Status) VALUES (1, 'Lorroria DalriVel\clip.mpg', 4)")
             install.Sql("INSERT INTO ContentLink (FileSetID, ContentFileID, PlayOrder, AllowControls) VALUES (1, 1, 1, 1)")
             File.WriteAllText(Path.Combine(install.Root, "Lorroria DalriVel", "clip.mpg"), "video")
             ' A registered user whose age was checked, on the fifth start.
-            Dim restore As New List(Of Action) From {Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1), Install.SetValue(Registry.CurrentUser, UserKey, "MA", 30), Install.SetValue(Registry.CurrentUser, UserKey, "OpenCount", 5)}
+            Dim restore As New List(Of Action) From {Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1), Install.SetValue(Registry.CurrentUser, UserKey, "MA", 30), Install.SetValue(Registry.CurrentUser, UserKey, "OpenCount", 5), Install.SetValue(Registry.ClassesRoot, IconKey, "", "player.exe,2")}
             Try
-                Using session As Process = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "player-session.sh") & """ """ & install.Root & """") With {.UseShellExecute = False})
-                    Assert.True(session.WaitForExit(120000))
-                End Using
+                RunSession(install)
+                Assert.Equal(Color.White.ToArgb(), PixelAt(install, "started.png", 300, 240))
 
                 Assert.Equal(New Object() {1}, install.Sql("SELECT FileID FROM CLICKS WHERE DalriVelID = 44444 AND FileSetID = 1").ToArray())
                 Assert.Equal(New Object() {1}, install.Sql("SELECT NumberofPlays FROM FileSets WHERE FileSetID = 1").ToArray())
@@ -33,15 +69,13 @@ Public Class PlayerRunTests
                 Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(UserKey)
                     Assert.Equal("6", key.GetValue("OpenCount").ToString())
                 End Using
+                Using key As RegistryKey = Registry.ClassesRoot.OpenSubKey(IconKey)
+                    Assert.Equal("player.exe,1", key.GetValue(""))
+                End Using
                 Assert.Equal("second copy exited", File.ReadAllText(Path.Combine(install.Root, "second.txt")).Trim())
                 ' P2: an address shows the browser over the channel menu; Home brings the player back.
-                Dim menuPoint As Func(Of String, Color) = Function(shot)
-                                                              Using picture As New Bitmap(Path.Combine(install.Root, shot))
-                                                                  Return picture.GetPixel(313, 378)
-                                                              End Using
-                                                          End Function
-                Assert.Equal(Color.Black.ToArgb(), menuPoint("browsed.png").ToArgb())
-                Assert.NotEqual(Color.Black.ToArgb(), menuPoint("home.png").ToArgb())
+                Assert.Equal(Color.Black.ToArgb(), PixelAt(install, "browsed.png", 313, 378))
+                Assert.NotEqual(Color.Black.ToArgb(), PixelAt(install, "home.png", 313, 378))
                 ' P8: after Yes the video is gone: its set leaves the channel, with its links and file.
                 Assert.Equal(New Object() {-1L}, install.Sql("SELECT GroupID FROM FileSets WHERE FileSetID = 1").ToArray())
                 Assert.Empty(install.Sql("SELECT ContentFileID FROM ContentLink WHERE FileSetID = 1"))

@@ -3,9 +3,12 @@
 # acts as a person would: opens the first channel, clicks the first video, starts a second copy
 # and answers its message, deletes the video (Yes), types an address and Enter, clicks Home, then
 # Web. Screenshots and what was seen go to the install folder.
-#   player-session.sh INSTALL_ROOT
+#   player-session.sh INSTALL_ROOT [look]   (look: only start it and take started.png)
 set -u
 cd "$1/Lorroria DalriVel"
+if [ "${2:-}" = look ]; then
+  exec xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '"./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../player.log 2>&1 & sleep 12; import -window root ../started.png; kill $!'
+fi
 xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '
   "./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../player.log 2>&1 &
   player=$!
