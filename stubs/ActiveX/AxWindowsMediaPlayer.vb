@@ -24,7 +24,6 @@ Namespace WMPLib
     End Interface
 
     Public Interface IWMPPlaylist
-        ReadOnly Property name As String
         ReadOnly Property count As Integer
         ReadOnly Property Item(ByVal lIndex As Integer) As IWMPMedia
         Sub appendItem(ByVal pIWMPMedia As IWMPMedia)
@@ -90,7 +89,7 @@ Namespace AxWMPLib
         End Property
 
         Public Function newPlaylist(ByVal bstrName As String) As WMPLib.IWMPPlaylist Implements WMPLib.IWMPPlaylistCollection.newPlaylist
-            Return New Playlist(bstrName)
+            Return New Playlist()
         End Function
 
         Public Function newMedia(ByVal bstrURL As String) As WMPLib.IWMPMedia
@@ -171,17 +170,6 @@ Namespace AxWMPLib
             Implements WMPLib.IWMPPlaylist
 
             Private ReadOnly items As New List(Of WMPLib.IWMPMedia)
-            Private ReadOnly mName As String
-
-            Public Sub New(ByVal name As String)
-                mName = name
-            End Sub
-
-            Public ReadOnly Property name As String Implements WMPLib.IWMPPlaylist.name
-                Get
-                    Return mName
-                End Get
-            End Property
 
             Public ReadOnly Property count As Integer Implements WMPLib.IWMPPlaylist.count
                 Get

@@ -11,8 +11,6 @@ Namespace Global.System.Data.OleDb
 
     Public Enum OleDbType
         [Integer] = 3
-        VarChar = 200
-        [Date] = 7
     End Enum
 
     Public Class OleDbException
@@ -24,7 +22,6 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbConnection
-        Implements IDisposable
 
         Private mConnectionString As String
         Friend Sqlite As SqliteConnection
@@ -45,14 +42,8 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
-        Public ReadOnly Property State As ConnectionState
-            Get
-                Return If(Sqlite Is Nothing, ConnectionState.Closed, ConnectionState.Open)
-            End Get
-        End Property
-
         ''' <summary>The file named by DATA SOURCE in the Jet connection string.</summary>
-        Public ReadOnly Property DataSource As String
+        Private ReadOnly Property DataSource As String
             Get
                 For Each pair As String In mConnectionString.Split(";"c)
                     Dim parts As String() = pair.Split(New Char() {"="c}, 2)
@@ -81,10 +72,6 @@ Namespace Global.System.Data.OleDb
             If Sqlite IsNot Nothing Then Sqlite.Dispose()
             Sqlite = Nothing
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
     End Class
 
     Public Class OleDbParameter
@@ -100,10 +87,6 @@ Namespace Global.System.Data.OleDb
             Return Add(New OleDbParameter With {.ParameterName = parameterName, .OleDbType = type})
         End Function
 
-        Public Overloads Function Add(ByVal parameterName As String, ByVal type As OleDbType, ByVal size As Integer) As OleDbParameter
-            Return Add(parameterName, type)
-        End Function
-
         Public Overloads Function Add(ByVal parameter As OleDbParameter) As OleDbParameter
             MyBase.Add(parameter)
             Return parameter
@@ -115,19 +98,11 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbCommand
-        Implements IDisposable
 
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
         Public Property CommandType As CommandType = CommandType.Text
         Public ReadOnly Property Parameters As New OleDbParameterCollection
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal commandText As String)
-            Me.CommandText = commandText
-        End Sub
 
         Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection)
             Me.CommandText = commandText
@@ -166,15 +141,6 @@ Namespace Global.System.Data.OleDb
             End Try
         End Function
 
-        Public Function ExecuteScalar() As Object
-            Using reader As OleDbDataReader = ExecuteReader()
-                If Not reader.Read() Then Return Nothing
-                Return reader.GetValue(0)
-            End Using
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     ''' <summary>
@@ -182,7 +148,6 @@ Namespace Global.System.Data.OleDb
     ''' dates (stored as text) as DateTime; reading a NULL as a value is an InvalidCastException.
     ''' </summary>
     Public Class OleDbDataReader
-        Implements IDisposable
 
         Private ReadOnly reader As SqliteDataReader
         Private ReadOnly closeWith As OleDbConnection
@@ -202,12 +167,6 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        Public ReadOnly Property FieldCount As Integer
-            Get
-                Return reader.FieldCount
-            End Get
-        End Property
-
         Public Function GetOrdinal(ByVal name As String) As Integer
             For i As Integer = 0 To reader.FieldCount - 1
                 If String.Equals(reader.GetName(i), name, StringComparison.OrdinalIgnoreCase) Then Return i
@@ -215,25 +174,9 @@ Namespace Global.System.Data.OleDb
             Throw New IndexOutOfRangeException(name)
         End Function
 
-        Public Function GetName(ByVal i As Integer) As String
-            Return reader.GetName(i)
-        End Function
-
         Public Function GetValue(ByVal i As Integer) As Object
             Return reader.GetValue(i)
         End Function
-
-        Default Public ReadOnly Property Item(ByVal name As String) As Object
-            Get
-                Return GetValue(GetOrdinal(name))
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal i As Integer) As Object
-            Get
-                Return GetValue(i)
-            End Get
-        End Property
 
         Public Function IsDBNull(ByVal i As Integer) As Boolean
             Return reader.IsDBNull(i)
@@ -247,14 +190,6 @@ Namespace Global.System.Data.OleDb
 
         Public Function GetInt32(ByVal i As Integer) As Integer
             Return Convert.ToInt32(NotNull(i), CultureInfo.InvariantCulture)
-        End Function
-
-        Public Function GetInt16(ByVal i As Integer) As Short
-            Return Convert.ToInt16(NotNull(i), CultureInfo.InvariantCulture)
-        End Function
-
-        Public Function GetBoolean(ByVal i As Integer) As Boolean
-            Return Convert.ToInt64(NotNull(i), CultureInfo.InvariantCulture) <> 0
         End Function
 
         Public Function GetString(ByVal i As Integer) As String
@@ -272,10 +207,6 @@ Namespace Global.System.Data.OleDb
         Public Sub Close()
             reader.Close()
             If closeWith IsNot Nothing Then closeWith.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
     End Class
 

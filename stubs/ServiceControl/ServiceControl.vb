@@ -97,13 +97,12 @@ Namespace Global.System.ServiceProcess
         Inherits Installer
 
         Public Property ServiceName As String
-        Public Property DisplayName As String
         Public Property StartType As ServiceStartMode = ServiceStartMode.Manual
 
         Public Overrides Sub Install(ByVal stateSaver As IDictionary)
             Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(ServiceController.ServiceKey(ServiceName))
                 key.SetValue("ImagePath", Context.Parameters("assemblypath"))
-                key.SetValue("DisplayName", If(DisplayName, ServiceName))
+                key.SetValue("DisplayName", ServiceName)
                 key.SetValue("Start", CInt(StartType))
                 ' SERVICE_WIN32_OWN_PROCESS
                 key.SetValue("Type", &H10)

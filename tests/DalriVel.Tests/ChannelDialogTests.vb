@@ -8,7 +8,7 @@ Imports System.Reflection
 Public Class ChannelDialogTests
 
     Private ReadOnly database As String = Install.ServiceDatabase()
-    Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & Install.TestRoot & "/Lorroria DalriVel\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
+    Private ReadOnly connection As String = Install.PlayerConnection(Install.TestRoot & "/Lorroria DalriVel")
 
     Public Sub New()
         ' Channel 401 will be turned off and 402 on. File 14 is in a set of each; 13 was expired.

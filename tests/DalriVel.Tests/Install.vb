@@ -153,6 +153,28 @@ Public Class Install
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
+    ''' <summary>The connection string the player builds for the program folder given.</summary>
+    Public Shared Function PlayerConnection(ByVal programFolder As String) As String
+        Return "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & programFolder & "\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
+    End Function
+
+    ''' <summary>DraleZa's media player as frmMaster makes it, for the program folder given.</summary>
+    Public Shared Function NewPlayer(ByVal programFolder As String) As DraleZa.ucMediaPlayer
+        Return New DraleZa.ucMediaPlayer(programFolder, PlayerConnection(programFolder), "44444.dsa", 401, 498, 3, Color.Black, Color.Black, Color.White, True, True, True, 44444, Color.Black, Color.Red)
+    End Function
+
+    ''' <summary>Runs installutil on a program of this install.</summary>
+    Public Function InstallUtil(ByVal program As String, Optional ByVal uninstall As Boolean = False) As Integer
+        Return Run(Path.Combine(Binex, "InstallUtil.exe"), 60, If(uninstall, "/u ", "") & """" & program & """")
+    End Function
+
+    ''' <summary>Reads a value afresh: Mono reads the registry's file again only for a key opened anew.</summary>
+    Public Shared Function Value(ByVal hive As Microsoft.Win32.RegistryKey, ByVal key As String, ByVal name As String) As Object
+        Using k As Microsoft.Win32.RegistryKey = hive.OpenSubKey(key)
+            Return k.GetValue(name)
+        End Using
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Root, True)
     End Sub

@@ -10,14 +10,12 @@ Public Class InstallerTests
         Using install As New Install()
             Dim service As String = Path.Combine(install.Binex, "GaltaTo.exe")
             Try
-                Assert.Equal(0, install.Run(Path.Combine(install.Binex, "InstallUtil.exe"), 60, """" & service & """"))
-                Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(ServiceKey)
-                    Assert.Equal(service, key.GetValue("ImagePath"))
-                    Assert.Equal(&H110, key.GetValue("Type"))
-                End Using
+                Assert.Equal(0, install.InstallUtil(service))
+                Assert.Equal(service, Install.Value(Registry.LocalMachine, ServiceKey, "ImagePath"))
+                Assert.Equal(&H110, Install.Value(Registry.LocalMachine, ServiceKey, "Type"))
                 Assert.NotEqual(0, Install.ServiceProcess())
 
-                Assert.Equal(0, install.Run(Path.Combine(install.Binex, "InstallUtil.exe"), 60, "/u """ & service & """"))
+                Assert.Equal(0, install.InstallUtil(service, uninstall:=True))
                 Assert.Null(Registry.LocalMachine.OpenSubKey(ServiceKey))
                 Assert.Equal(0, Install.ServiceProcess())
             Finally
@@ -32,7 +30,7 @@ Public Class InstallerTests
         Using install As New Install()
             Dim service As String = Path.Combine(install.Binex, "GaltaTo.exe")
             Try
-                install.Run(Path.Combine(install.Binex, "InstallUtil.exe"), 60, """" & service & """")
+                install.InstallUtil(service)
                 Dim before As Integer = Install.ServiceProcess()
 
                 Call New DraleZa.MILEDEXInterface().refreshcma()
@@ -50,8 +48,8 @@ Public Class InstallerTests
     Public Sub ThePlayerInstallerRefreshesTheDesktopIcons()
         Using install As New Install()
             Dim player As String = Path.Combine(install.Root, "Lorroria DalriVel", "Lorroria DalriVel.exe")
-            Assert.Equal(0, install.Run(Path.Combine(install.Binex, "InstallUtil.exe"), 60, """" & player & """"))
-            Assert.Equal(0, install.Run(Path.Combine(install.Binex, "InstallUtil.exe"), 60, "/u """ & player & """"))
+            Assert.Equal(0, install.InstallUtil(player))
+            Assert.Equal(0, install.InstallUtil(player, uninstall:=True))
             Assert.Equal(2, File.ReadAllLines(install.CallLog).Count(Function(l) l.StartsWith("SHChangeNotify(0x08000000")))
         End Using
     End Sub

@@ -11,7 +11,6 @@ Public Class PlayerControlTests
     Private Const UserKey As String = "Software\DalriVel\44444"
     Private ReadOnly database As String = Install.ServiceDatabase()
     Private ReadOnly startup As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
-    Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & startup & "\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
 
     Public Sub New()
         ' A set with a thumbnail that does not play (PlayOrder 0), two videos and a leave-behind.
@@ -32,7 +31,9 @@ Public Class PlayerControlTests
     Public Sub ASetPlaysItsVideosAndTheTransportAndLeaveBehindFollow()
         Dim restore As New List(Of Action) From {Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1), Install.SetValue(Registry.CurrentUser, UserKey, "MA", 30)}
         Using host As New Form With {.Width = 1040, .Height = 700}
-            Dim mp As New DraleZa.ucMediaPlayer(startup, connection, "44444.dsa", 401, 498, 3, Color.Black, Color.Black, Color.White, True, True, True, 44444, Color.Black, Color.Red) With {.Width = 1040, .Height = 640}
+            Dim mp As DraleZa.ucMediaPlayer = Install.NewPlayer(startup)
+            mp.Width = 1040
+            mp.Height = 640
             host.Controls.Add(mp)
             host.Show()
             Application.DoEvents()

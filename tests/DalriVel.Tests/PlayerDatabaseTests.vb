@@ -7,7 +7,7 @@ Public Class PlayerDatabaseTests
 
     Private ReadOnly database As String = Install.ServiceDatabase()
     Private ReadOnly appPath As String = Path.Combine(Install.TestRoot, "Lorroria DalriVel")
-    Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & appPath & "\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
+    Private ReadOnly connection As String = Install.PlayerConnection(appPath)
     Private ReadOnly db As New DraleZa.DbInterface(connection)
     Private ReadOnly contentFolder As String = "content-" & Guid.NewGuid().ToString("N")
 

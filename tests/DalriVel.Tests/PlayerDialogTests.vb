@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 Public Class PlayerDialogTests
 
     Private ReadOnly database As String = Install.ServiceDatabase()
-    Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & Install.TestRoot & "/Lorroria DalriVel\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
+    Private ReadOnly connection As String = Install.PlayerConnection(Install.TestRoot & "/Lorroria DalriVel")
 
     Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal test As Func(Of T, Boolean)) As T
         Return Install.AllControls(form).OfType(Of T)().First(test)
@@ -21,9 +21,7 @@ Public Class PlayerDialogTests
                 alert.Checked = True
                 Find(Of Button)(options, Function(b) b.Name = "cmdSet").PerformClick()
             End Using
-            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\DalriVel\44444")
-                Assert.Equal(1, key.GetValue("AlertEnabled"))
-            End Using
+            Assert.Equal(1, Install.Value(Registry.CurrentUser, "Software\DalriVel\44444", "AlertEnabled"))
         Finally
             restore()
         End Try
@@ -52,7 +50,7 @@ Public Class PlayerDialogTests
             Install.SetValue(Registry.LocalMachine, "Software\DalriVel", "AccumValue", "7"),
             Install.SetValue(Registry.CurrentUser, "Software\DalriVel\44444", "Registered", 0)}
         Try
-            Using player As New DraleZa.ucMediaPlayer(AppDomain.CurrentDomain.BaseDirectory, connection, "44444.dsa", 401, 498, 3, Color.Black, Color.Black, Color.White, True, True, True, 44444, Color.Black, Color.Red),
+            Using player As DraleZa.ucMediaPlayer = Install.NewPlayer(AppDomain.CurrentDomain.BaseDirectory),
                   registration As New DraleZa.frmUserInfo(44444) With {.CallingControl = player}
                 registration.Show()
                 Find(Of RadioButton)(registration, Function(r) r.Name = "RadioFemale").Checked = True
@@ -63,9 +61,7 @@ Public Class PlayerDialogTests
             End Using
             ' Female is answer 1; months count from 1.
             Assert.Equal(New Object() {"1", "6", "1990"}, Install.Sql(database, "SELECT [Value] FROM USERINFO WHERE DalriVelID = 44444 AND Uploaded = 0 ORDER BY QuestionID").ToArray())
-            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\DalriVel\44444")
-                Assert.Equal(1, key.GetValue("Registered"))
-            End Using
+            Assert.Equal(1, Install.Value(Registry.CurrentUser, "Software\DalriVel\44444", "Registered"))
         Finally
             restore.ForEach(Sub(r) r())
         End Try

@@ -66,12 +66,8 @@ Public Class PlayerRunTests
                 Assert.Equal(New Object() {1}, install.Sql("SELECT NumberofPlays FROM FileSets WHERE FileSetID = 1").ToArray())
                 Assert.NotEmpty(install.Sql("SELECT PlayID FROM PLAYFILESET WHERE FileSetID = 1"))
                 Assert.Equal(New Object() {401L, 402L, 403L, 404L, 495L, 499L}, install.Sql("SELECT GroupID FROM FileGroups ORDER BY GroupID").ToArray())
-                Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(UserKey)
-                    Assert.Equal("6", key.GetValue("OpenCount").ToString())
-                End Using
-                Using key As RegistryKey = Registry.ClassesRoot.OpenSubKey(IconKey)
-                    Assert.Equal("player.exe,1", key.GetValue(""))
-                End Using
+                Assert.Equal("6", Install.Value(Registry.CurrentUser, UserKey, "OpenCount").ToString())
+                Assert.Equal("player.exe,1", Install.Value(Registry.ClassesRoot, IconKey, ""))
                 Assert.Equal("second copy exited", File.ReadAllText(Path.Combine(install.Root, "second.txt")).Trim())
                 ' P2: an address shows the browser over the channel menu; Home brings the player back.
                 Assert.Equal(Color.Black.ToArgb(), PixelAt(install, "browsed.png", 313, 378))

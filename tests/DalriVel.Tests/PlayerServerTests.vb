@@ -10,14 +10,10 @@ Public Class PlayerServerTests
     Private Const UserKey As String = "Software\DalriVel\44444"
     Private ReadOnly database As String = Install.ServiceDatabase()
     Private ReadOnly startup As String = AppDomain.CurrentDomain.BaseDirectory
-    Private ReadOnly connection As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & startup & "\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=DATABASE_PASSWORD"
+    Private ReadOnly connection As String = Install.PlayerConnection(startup)
 
     Public Sub New(ByVal server As ServerFixture)
     End Sub
-
-    Private Function NewPlayer() As DraleZa.ucMediaPlayer
-        Return New DraleZa.ucMediaPlayer(startup, connection, "44444.dsa", 401, 498, 3, Color.Black, Color.Black, Color.White, True, True, True, 44444, Color.Black, Color.Red)
-    End Function
 
     <Fact>
     Public Sub TheAgeIsCheckedWithTheServerAndKept()
@@ -31,13 +27,11 @@ Public Class PlayerServerTests
             upload.UploadUserInfo(44444, 3, "1990", 7)
             upload.UploadUserInfo(44444, 2, "6", 7)
             Using host As New Form()
-                host.Controls.Add(NewPlayer())
+                host.Controls.Add(Install.NewPlayer(startup))
                 host.Show()
             End Using
             Dim age As Integer = Date.Today.Year - 1990 - If(Date.Today < New Date(Date.Today.Year, 6, 1), 1, 0)
-            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(UserKey)
-                Assert.Equal(age, key.GetValue("MA"))
-            End Using
+            Assert.Equal(age, Install.Value(Registry.CurrentUser, UserKey, "MA"))
         Finally
             restore.ForEach(Sub(r) r())
         End Try
@@ -48,7 +42,7 @@ Public Class PlayerServerTests
         Install.Sql(database, "INSERT INTO FileGroups (GroupID, GroupName, enabled, SortOrder) VALUES (401, 'Music Videos', 1, 1), (402, 'Studio', 0, 2), (301, 'Elsewhere', 1, 3)")
         Dim restore As New List(Of Action) From {Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1), Install.SetValue(Registry.CurrentUser, UserKey, "MA", 30)}
         Using host As New Form()
-            Dim player As DraleZa.ucMediaPlayer = NewPlayer()
+            Dim player As DraleZa.ucMediaPlayer = Install.NewPlayer(startup)
             host.Controls.Add(player)
             host.Show()
             Using dialog As New DraleZa.frmChannels(connection, 401, 498, Color.Black, Color.White) With {.TargetMediaPlayer = player}

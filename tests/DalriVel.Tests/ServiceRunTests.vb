@@ -14,13 +14,6 @@ Public Class ServiceRunTests
         Me.server = server
     End Sub
 
-    ''' <summary>Reads a value afresh: Mono reads the registry's file again only for a key opened anew.</summary>
-    Private Shared Function Value(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String) As Object
-        Using k As RegistryKey = hive.OpenSubKey(key)
-            Return k.GetValue(name)
-        End Using
-    End Function
-
     <Fact>
     Public Sub TheServiceSyncsDownloadsUploadsAndCleansUp()
         server.AddSet(2, 401, 2, "Lorroria DalriVel\old.mpg", 100, expires:="2000-01-01")
@@ -41,12 +34,12 @@ Public Class ServiceRunTests
 
                 ' G1: an ID from the server, kept in the registry.
                 ' (The service leaves the key open; Mono writes it to its file a few seconds later.)
-                Assert.True(Install.WaitFor(Function() Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue") IsNot Nothing, 15))
-                Dim id As String = Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue").ToString()
+                Assert.True(Install.WaitFor(Function() Install.Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue") IsNot Nothing, 15))
+                Dim id As String = Install.Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue").ToString()
                 Assert.Equal(id, server.Recorded("GetSystemID").Last()(2))
                 ' G2, G3: the set and its file, where the player reads it, and the channel's icon.
                 Assert.Equal(File.ReadAllBytes(Path.Combine(server.Content, "Lorroria DalriVel", "welcome.mpg")), File.ReadAllBytes(welcome))
-                Assert.True(Install.WaitFor(Function() "Lorroria DalriVel.exe,2".Equals(Value(Registry.ClassesRoot, IconKey, "")), 10))
+                Assert.True(Install.WaitFor(Function() "Lorroria DalriVel.exe,2".Equals(Install.Value(Registry.ClassesRoot, IconKey, "")), 10))
                 ' G5: an expired file is deleted with its row once it is complete; the time is kept.
                 Assert.True(Install.WaitFor(Function() install.Sql("SELECT FileSetID FROM FileSets WHERE FileSetID = 2").Any() AndAlso Not install.Sql("SELECT FileID FROM ContentFiles WHERE FileID = 2").Any(), 60))
                 Assert.False(File.Exists(Path.Combine(install.Root, "Lorroria DalriVel", "old.mpg")))

@@ -108,9 +108,9 @@ Public Class TransferTests
                                         End Function, 10))
 
             click("Button4")
-            Assert.Equal("test.exe,2", Registry.ClassesRoot.OpenSubKey(iconKey).GetValue(""))
+            Assert.Equal("test.exe,2", Install.Value(Registry.ClassesRoot, iconKey, ""))
             click("Button5")
-            Assert.Equal("test.exe,1", Registry.ClassesRoot.OpenSubKey(iconKey).GetValue(""))
+            Assert.Equal("test.exe,1", Install.Value(Registry.ClassesRoot, iconKey, ""))
         End Using
         Registry.ClassesRoot.DeleteSubKeyTree("CLSID\{ac6b6ce1-dbe4-4138-98cd-d070758e5e91}", False)
     End Sub
