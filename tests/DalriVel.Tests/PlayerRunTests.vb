@@ -48,6 +48,30 @@ Public Class PlayerRunTests
     End Sub
 
     <Fact>
+    Public Sub TheTwentiethStartRunsTheUpdater()
+        Using install As New Install()
+            ServiceDatabase(install)
+            Dim waiting As String = Path.Combine(install.Binex, "DalriVelAlert.tmp")
+            File.Copy(Path.Combine(install.Binex, "DalriVelAlert.exe"), waiting)
+            Dim restore As New List(Of Action) From {
+                Install.SetValue(Registry.CurrentUser, UserKey, "Registered", 1),
+                Install.SetValue(Registry.CurrentUser, UserKey, "MA", 30),
+                Install.SetValue(Registry.CurrentUser, UserKey, "OpenCount", 19),
+                Install.SetValue(Registry.LocalMachine, "SYSTEM\CurrentControlSet\Services\GaltaTo", "ImagePath", Path.Combine(install.Binex, "GaltaTo.exe"))}
+            Try
+                RunSession(install, "look")
+                ' The updater took the new alert poller from its .tmp file.
+                Assert.True(Install.WaitFor(Function() Not File.Exists(waiting), 30))
+            Finally
+                install.StopService()
+                install.Run(Path.Combine(install.Binex, "KillProcess.exe"), 30, "DalriVelAlert")
+                restore.ForEach(Sub(r) r())
+                Registry.LocalMachine.DeleteSubKeyTree("SYSTEM\CurrentControlSet\Services\GaltaTo", False)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ThePlayerShowsTheChannelPlaysAVideoAndRunsOnce()
         Using install As New Install()
             ' The service's database, with a set whose file was downloaded.
