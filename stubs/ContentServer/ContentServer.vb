@@ -191,7 +191,7 @@ Namespace Global.ContentServer
 
         <WebMethod(MessageName:="UploadClicks"), SoapDocumentMethod("http://tempuri.org/UpLoadClicks/UploadClicks/UploadClicks")>
         Public Function Upload(ByVal argSystemid As Integer, ByVal argDalriVelID As Integer, ByVal argFileSetID As Integer, ByVal argClickDate As Date, ByVal argClickID As Integer, ByVal argFileID As Integer) As Integer
-            Return Record("UploadClicks", argSystemid, argDalriVelID, argFileSetID, argClickDate.ToString("s"), argClickID, argFileID)
+            Return New Ccav2().UploadClicks(argSystemid, argDalriVelID, argFileSetID, argClickDate, argClickID, argFileID)
         End Function
     End Class
 

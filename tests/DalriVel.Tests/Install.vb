@@ -124,6 +124,12 @@ Public Class Install
         File.Delete(ServiceLockFile)
     End Sub
 
+    ''' <summary>Ends the service and removes its key, as after any test that installed it.</summary>
+    Public Sub RemoveService()
+        StopService()
+        Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SYSTEM\CurrentControlSet\Services\GaltaTo", False)
+    End Sub
+
     ''' <summary>The processes running a program of this install, by its path on their command line.</summary>
     Public Function Running(ByVal name As String) As List(Of Integer)
         Dim found As New List(Of Integer)

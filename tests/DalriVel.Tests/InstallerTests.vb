@@ -19,8 +19,7 @@ Public Class InstallerTests
                 Assert.Null(Registry.LocalMachine.OpenSubKey(ServiceKey))
                 Assert.Equal(0, Install.ServiceProcess())
             Finally
-                install.StopService()
-                Registry.LocalMachine.DeleteSubKeyTree(ServiceKey, False)
+                install.RemoveService()
             End Try
         End Using
     End Sub
@@ -38,8 +37,7 @@ Public Class InstallerTests
                 Assert.NotEqual(0, Install.ServiceProcess())
                 Assert.NotEqual(before, Install.ServiceProcess())
             Finally
-                install.StopService()
-                Registry.LocalMachine.DeleteSubKeyTree(ServiceKey, False)
+                install.RemoveService()
             End Try
         End Using
     End Sub

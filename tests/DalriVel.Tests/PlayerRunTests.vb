@@ -63,10 +63,9 @@ Public Class PlayerRunTests
                 ' The updater took the new alert poller from its .tmp file.
                 Assert.True(Install.WaitFor(Function() Not File.Exists(waiting), 30))
             Finally
-                install.StopService()
                 install.Run(Path.Combine(install.Binex, "KillProcess.exe"), 30, "DalriVelAlert")
                 restore.ForEach(Sub(r) r())
-                Registry.LocalMachine.DeleteSubKeyTree("SYSTEM\CurrentControlSet\Services\GaltaTo", False)
+                install.RemoveService()
             End Try
         End Using
     End Sub

@@ -23,9 +23,8 @@ Public Class UpdaterTests
             Assert.Equal(0, install.Run(Path.Combine(install.Binex, "DalriVelRNA.exe")))
             check()
         Finally
-            install.StopService()
             install.Run(Path.Combine(install.Binex, "KillProcess.exe"), 30, "DalriVelAlert")
-            Registry.LocalMachine.DeleteSubKeyTree(ServiceKey, False)
+            install.RemoveService()
         End Try
     End Sub
 
