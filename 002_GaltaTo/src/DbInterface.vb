@@ -628,6 +628,7 @@ Public Class DbInterface
         ' this routine returns the fileset ID given only a file id
         '  this was needed on a call to complete the file copy - the file info does not contain the fileset id - yet.
 
+        Dim MyConn As New OleDbConnection(connectionString)
         Try
             '****************************
             'Entry point defintion:
@@ -638,7 +639,6 @@ Public Class DbInterface
             '   
             '******************************************
 
-            Dim MyConn As New OleDbConnection(connectionString)
             Dim MyCmd As OleDbCommand
             Dim DR As OleDbDataReader
             MyConn.Open()
@@ -648,7 +648,7 @@ Public Class DbInterface
             '*******************************************
             Dim tsql As String
             ' When the file has no link, Max returns one row holding a null. GetInt32 then throws,
-            ' and the Catch returns 0.
+            ' and the Catch closes the connection and returns 0.
             tsql = " select Max(FileSetID) as MaxID from ContentLink where ContentFileID = " & argFileID.ToString
             MyCmd = New OleDbCommand(tsql, MyConn)
             MyCmd.CommandType = CommandType.Text
@@ -670,6 +670,7 @@ Public Class DbInterface
             DR.Close()
             MyConn.Close()
         Catch
+            MyConn.Close()
             Return 0
         End Try
     End Function
@@ -1125,10 +1126,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
 
     Public Sub DeleteFileGroups(ByVal argGroupid As Integer)
@@ -1179,7 +1179,7 @@ Public Class DbInterface
                     MyCmd.ExecuteNonQuery()
                 End If
                 If argColumnTypeandSize = "TEXT" Then
-                    tsql = "ALTER TABLE " & argTablename & " ADD " & argColumnName & " " & argColumnTypeandSize & " DEFAULT NONE"
+                    tsql = "ALTER TABLE " & argTablename & " ADD " & argColumnName & " " & argColumnTypeandSize & " DEFAULT 'NONE'"
                     MyCmd = New OleDbCommand(tsql, MyConn)
                     MyCmd.CommandType = CommandType.Text
                     MyCmd.ExecuteNonQuery()
@@ -1256,10 +1256,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
     Public Sub CreateTimeTable()
 
@@ -1283,10 +1282,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
     Public Sub CreateGenderTable()
 
@@ -1304,10 +1302,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
     Public Sub CreateAgeTable()
 
@@ -1325,10 +1322,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
 
     Public Sub CreateUserInfoTable()
@@ -1347,10 +1343,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
 
     Public Sub CreatePlayTable()
@@ -1369,10 +1364,9 @@ Public Class DbInterface
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
 
-            MyConn.Close()
-
         Catch
         End Try
+        MyConn.Close()
     End Sub
     Public Sub AddError(ByVal argsystemID As Integer, ByVal argDalriVelID As Integer, ByVal argErrorText As String)
         'Given information, it inserts the information into thedatabase
@@ -1392,7 +1386,11 @@ Public Class DbInterface
 
         MyCmd = New OleDbCommand(tsql, MyConn)
         MyCmd.Parameters.AddWithValue("@ErrorText", argErrorText.ToString)
-        MyCmd.ExecuteNonQuery()
+        Try
+            MyCmd.ExecuteNonQuery()
+        Finally
+            MyConn.Close()
+        End Try
 
     End Sub
 

@@ -149,82 +149,86 @@ Public Class FileTransfer
 
         iWaitCntr = 0
         boolComplete = False
-        Do While Not iWaitCntr
+        Try
+            Do While Not iWaitCntr
 
-            If Interrupt Then
-                ' they have cancelled this....
-                Interrupt = False
-                Exit Do
-            End If
-
-            LastPacketAttempted = curSeqNo
-            curSeqNo = Int(tfile.Length / CurFile.PacketSize) + 1
-            boolargh = False
-            Try
-                oFileBlock = dsv2.GetFileBlock(1, CurFile.FileID, curSeqNo, CurFile.PacketSize)
-            Catch e As Exception
-                '============== catching web server down error
-                ' for now, just end the transfer (and sleep to avoid endless loop until we figure out what to do longer term. 
-                FileTransferState = enumFileTransferState.Idle
-                Threading.Thread.Sleep(10000)
-                tfile.Close()
-                Exit Sub
-            End Try
-
-
-            If oFileBlock.SeqNo <> curSeqNo Then
-                boolargh = True
-            End If
-
-            '=============== What do you want to do if you have a bad transfer - close the stream
-            ' and start over (deleting the file) or just let it go again and hope it got corrected.
-            ' or use the packet again.  right now we are leaving this as is.............
-
-            If boolargh Then
-                Try
-                    tfile.Close()
-                Catch
-                End Try
-                FileTransferState = enumFileTransferState.Idle
-                Exit Sub
-            End If
-
-            If oFileBlock.PacketSize > 0 Then
-                tfile.Seek(0, SeekOrigin.End)
-                tfile.Write(oFileBlock.FileData, 0, oFileBlock.PacketSize)
-                LastPacketReceived = curSeqNo
-            End If
-
-            If oFileBlock.PacketSize < 4000 Then
-                tfile.Close()
-
-                ' if this file is complete (and we think it's done), check it's file size
-                '    and set boolDownloadComplete accordingly
-                boolCopySuccess = CopyFile()
-                Conn = New DbInterface
-                If boolCopySuccess Then
-                    Conn.UpdateFileStatus(CurFile.FileID, DbInterface.enumFileStatus.Complete)
-                    ' update icon if we are done
-                    If Conn.FileSetFinished(CurFile.FileID) Then
-                        ' update icon 
-                        Dim intChannelID As Integer
-                        intChannelID = Conn.GetChannelFromFileID(CurFile.FileID)
-
-                        Dim im As IconManager
-                        im = New IconManager
-                        im.MyGUID = RTrim(Conn.GetDalriVelGUIDFromChannelID(intChannelID))
-                        im.DalriVelID = Conn.GetDalriVelIDFromChannelID(intChannelID)
-                        im.TargetValue = 2
-                        im.ChangeIcon()
-                    End If
-                Else
-                    Conn.UpdateFileStatus(CurFile.FileID, DbInterface.enumFileStatus.FileCopyPending)
+                If Interrupt Then
+                    ' they have cancelled this....
+                    Interrupt = False
+                    Exit Do
                 End If
-                Exit Do
-            End If
+
+                LastPacketAttempted = curSeqNo
+                curSeqNo = Int(tfile.Length / CurFile.PacketSize) + 1
+                boolargh = False
+                Try
+                    oFileBlock = dsv2.GetFileBlock(1, CurFile.FileID, curSeqNo, CurFile.PacketSize)
+                Catch e As Exception
+                    '============== catching web server down error
+                    ' for now, just end the transfer (and sleep to avoid endless loop until we figure out what to do longer term. 
+                    FileTransferState = enumFileTransferState.Idle
+                    Threading.Thread.Sleep(10000)
+                    tfile.Close()
+                    Exit Sub
+                End Try
 
 
-        Loop
+                If oFileBlock.SeqNo <> curSeqNo Then
+                    boolargh = True
+                End If
+
+                '=============== What do you want to do if you have a bad transfer - close the stream
+                ' and start over (deleting the file) or just let it go again and hope it got corrected.
+                ' or use the packet again.  right now we are leaving this as is.............
+
+                If boolargh Then
+                    Try
+                        tfile.Close()
+                    Catch
+                    End Try
+                    FileTransferState = enumFileTransferState.Idle
+                    Exit Sub
+                End If
+
+                If oFileBlock.PacketSize > 0 Then
+                    tfile.Seek(0, SeekOrigin.End)
+                    tfile.Write(oFileBlock.FileData, 0, oFileBlock.PacketSize)
+                    LastPacketReceived = curSeqNo
+                End If
+
+                If oFileBlock.PacketSize < CurFile.PacketSize Then
+                    tfile.Close()
+
+                    ' if this file is complete (and we think it's done), check it's file size
+                    '    and set boolDownloadComplete accordingly
+                    boolCopySuccess = CopyFile()
+                    Conn = New DbInterface
+                    If boolCopySuccess Then
+                        Conn.UpdateFileStatus(CurFile.FileID, DbInterface.enumFileStatus.Complete)
+                        ' update icon if we are done
+                        If Conn.FileSetFinished(CurFile.FileID) Then
+                            ' update icon 
+                            Dim intChannelID As Integer
+                            intChannelID = Conn.GetChannelFromFileID(CurFile.FileID)
+
+                            Dim im As IconManager
+                            im = New IconManager
+                            im.MyGUID = RTrim(Conn.GetDalriVelGUIDFromChannelID(intChannelID))
+                            im.DalriVelID = Conn.GetDalriVelIDFromChannelID(intChannelID)
+                            im.TargetValue = 2
+                            im.ChangeIcon()
+                        End If
+                    Else
+                        Conn.UpdateFileStatus(CurFile.FileID, DbInterface.enumFileStatus.FileCopyPending)
+                    End If
+                    Exit Do
+                End If
+
+
+            Loop
+        Catch
+            ' An IO or database error ends this transfer; the stream is closed below.
+        End Try
         Try
             tfile.Close()
         Catch

@@ -534,6 +534,9 @@ Public Class GaltaTo
 
     Private Sub timerSystemID_elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
 
+        ' The retries below outlast the interval, so the timer waits for them.
+        timerSystemID.Stop()
+
         ' Try to get the SystemID again
         SystemID = GetSystemID()
 
@@ -552,6 +555,8 @@ Public Class GaltaTo
         ' If we DO have a SystemID, turn on the rest of timers
         If SystemID > 0 Then
             TurnOnTimers()
+        Else
+            timerSystemID.Start()
         End If
 
     End Sub
@@ -722,14 +727,14 @@ Public Class GaltaTo
 
         Dim strPath As String = m.FullyQualifiedName.Replace(m.Name, "")
 
+        Dim cnDalriVel As New OleDb.OleDbConnection(dbi.connectionString)
         Try
 
-            Dim cnDalriVel As New OleDb.OleDbConnection(dbi.connectionString)
             cnDalriVel.Open()
-            Dim strSelect As String = "SELECT * from CONTENTFILES where status = 4  and ExpirationDate < #" _
-            & argCurrentDalriVelTime.ToShortDateString() & "#"
+            Dim strSelect As String = "SELECT * from CONTENTFILES where status = 4  and ExpirationDate < ?"
             Dim cmdSelect As New OleDb.OleDbCommand(strSelect, cnDalriVel)
             cmdSelect.CommandType = CommandType.Text
+            cmdSelect.Parameters.AddWithValue("@ExpirationDate", argCurrentDalriVelTime.Date)
             dr = cmdSelect.ExecuteReader()
 
             ' Get the folder that we are in
@@ -762,6 +767,7 @@ Public Class GaltaTo
             cnDalriVel.Close()
 
         Catch
+            cnDalriVel.Close()
         End Try
     End Sub
 
@@ -905,7 +911,7 @@ Public Class GaltaTo
                 Dim strDestinFileName As String = strPath & "GaltaTo.tmp"
                 LastMILEDEXAttempt = Now
                 Try
-                    Dim sw As IO.FileStream = IO.File.OpenWrite(strDestinFileName)
+                    Dim sw As IO.FileStream = IO.File.Create(strDestinFileName)
                     If Not Fb.PacketSize = 0 Then
                         sw.Write(Fb.FileData, 0, Fb.PacketSize)
                     End If
@@ -1055,7 +1061,7 @@ Public Class GaltaTo
                     ' remove it.
                     If sfs.Remove = 1 Then
                         If dbi.DeleteFileSetandContentLink(sfs.FileSetID) Then
-                            Exit Sub
+                            Continue For
                         End If
                     End If
 

@@ -86,6 +86,8 @@ Imports Microsoft.Win32
             key2.Close()
             ctl.Start()
         Catch ex As Exception
+        Finally
+            If ctl IsNot Nothing Then ctl.Dispose()
         End Try
 
     End Sub
@@ -122,6 +124,7 @@ Imports Microsoft.Win32
             ctl.Dispose()
             ctl = Nothing
         Catch
+            If ctl IsNot Nothing Then ctl.Dispose()
         End Try
 
     End Sub

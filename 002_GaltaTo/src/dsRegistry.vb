@@ -24,7 +24,7 @@ Public Class dsRegistry
         Dim reg As RegistryKey
 
         Try
-            reg = Registry.CurrentUser.OpenSubKey(argPath, False)
+            reg = RegistryKey.OpenBaseKey(CType(argHive, RegistryHive), RegistryView.Default).OpenSubKey(argPath, False)
 
             GetRegistryValue = reg.GetValue(argKey)
 
@@ -50,13 +50,12 @@ Public Class dsRegistry
         Dim reg As RegistryKey
 
         Try
-            reg = Registry.CurrentUser.OpenSubKey(argPath, True)
+            reg = RegistryKey.OpenBaseKey(CType(argHive, RegistryHive), RegistryView.Default).OpenSubKey(argPath, True)
 
-            ' OpenSubKey returns Nothing for a missing key. The key is created first, then
-            ' reopened writable, because SetValue needs write access.
+            ' OpenSubKey returns Nothing for a missing key. CreateSubKey makes it and returns it
+            ' writable, as SetValue needs.
             If reg Is Nothing Then
-                Registry.CurrentUser.CreateSubKey(argPath)
-                reg = Registry.CurrentUser.OpenSubKey(argPath, True)
+                reg = RegistryKey.OpenBaseKey(CType(argHive, RegistryHive), RegistryView.Default).CreateSubKey(argPath)
             End If
 
             reg.SetValue(argKey, argValue)

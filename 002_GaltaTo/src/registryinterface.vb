@@ -6,16 +6,21 @@ Public Class RegistryInterface
     Public Function DeleteRegKey() As Boolean
         Dim rkSub As RegistryKey = Registry.LocalMachine.OpenSubKey("Software", True)
 
-        rkSub.DeleteSubKey("MyApp", True)
-        rkSub.Close()
+        Try
+            rkSub.DeleteSubKey("MyApp", True)
+        Finally
+            rkSub.Close()
+        End Try
         MsgBox("Deleted subkey MyApp")
+        Return True
     End Function
 
     Public Function AddRegKey(ByVal argKeyName As String, ByVal argSubKeyName As String) As Boolean
         Dim rkSub As RegistryKey = Registry.LocalMachine.OpenSubKey(argKeyName, True)
 
-        rkSub.CreateSubKey(argSubKeyName)
+        rkSub.CreateSubKey(argSubKeyName).Close()
         rkSub.Close()
+        Return True
     End Function
 
     Public Function Createregvalues() As Boolean
@@ -30,5 +35,6 @@ Public Class RegistryInterface
         End If
         rkSub.Close()
         MsgBox("Created values Version and AppName")
+        Return True
     End Function
 End Class

@@ -23,14 +23,15 @@ Namespace Global.System.Data.OleDb
             Return If(value, DBNull.Value)
         End Function
 
-        Private Function DateLiteral(ByVal text As String) As String
-            Return "'" & ParseDate(text).ToString(StoredDate, CultureInfo.InvariantCulture) & "'"
+        ''' <summary>Jet reads a #...# literal month first, whatever the region, and a quoted date by the region.</summary>
+        Private Function DateLiteral(ByVal text As String, Optional ByVal hashed As Boolean = False) As String
+            Return "'" & If(hashed, DateTime.Parse(text, CultureInfo.InvariantCulture), ParseDate(text)).ToString(StoredDate, CultureInfo.InvariantCulture) & "'"
         End Function
 
         Function ToSqlite(ByVal sql As String) As String
             Dim s As String = sql.Trim().TrimEnd(";"c)
             ' #12/31/2006# date literals, and dates written as quoted short-date strings.
-            s = Regex.Replace(s, "#([^#]+)#", Function(m) DateLiteral(m.Groups(1).Value))
+            s = Regex.Replace(s, "#([^#]+)#", Function(m) DateLiteral(m.Groups(1).Value, True))
             s = Regex.Replace(s, "'([^']*)'", Function(m) If(DateText.IsMatch(m.Groups(1).Value), DateLiteral(m.Groups(1).Value), m.Value))
             ' SELECT TOP n ... becomes ... LIMIT n.
             Dim top As Match = Regex.Match(s, "^(\s*SELECT\s+(DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
@@ -43,8 +44,8 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Jet's column types: COUNTER and "Int Identity" number rows by themselves, TEXT(n), NUMBER(n)
-        ''' and "DEFAULT NONE" are Jet's own, and Jet compares text without regard to case. ALTER TABLE
+        ''' Jet's column types: COUNTER and "Int Identity" number rows by themselves, TEXT(n) and NUMBER(n)
+        ''' are Jet's own, and Jet compares text without regard to case. ALTER TABLE
         ''' ... ADD takes no COLUMN keyword in Jet.
         ''' </summary>
         Private Function ToSqliteDdl(ByVal ddl As String) As String
@@ -56,7 +57,6 @@ Namespace Global.System.Data.OleDb
             End If
             s = Regex.Replace(s, "\bNUMBER\s*\(\s*\d+\s*\)", "INTEGER", RegexOptions.IgnoreCase)
             s = Regex.Replace(s, "\b((Var)?Char|TEXT)(\s*\(\s*\d+\s*\))?", "$1$3 COLLATE NOCASE", RegexOptions.IgnoreCase)
-            s = Regex.Replace(s, "\bDEFAULT\s+NONE\b", "DEFAULT 'NONE'", RegexOptions.IgnoreCase)
             s = Regex.Replace(s, "^(ALTER\s+TABLE\s+\S+\s+ADD)\s+(?!COLUMN\b)", "$1 COLUMN ", RegexOptions.IgnoreCase)
             Return s
         End Function

@@ -72,6 +72,21 @@ Public Class ServiceDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub OnlyExpiredContentIsDeletedInADayFirstRegion()
+        Dim deleteExpired As Reflection.MethodInfo = GetType(GaltaTo.GaltaTo).GetMethod("DeleteExpiredContent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Sql("INSERT INTO ContentFiles (FileID, FileName, Status, ExpirationDate) VALUES (61, 'x61', 4, '2026-06-01 00:00:00'), (62, 'x62', 4, '2025-06-01 00:00:00')")
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            ' 12 January 2026, written 12/01/2026 in this region.
+            deleteExpired.Invoke(New GaltaTo.GaltaTo(), New Object() {#1/12/2026#})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(New Object() {61L}, Sql("SELECT FileID FROM ContentFiles").ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ChannelsAreAddedThenUpdatedInPlace()
         dbi.CheckDalriVelChannels(401, "Music Videos", "MusicVideos.jpg", True)
         dbi.CheckDalriVelChannels(401, "Music Videos", "MusicVideos.jpg", False)

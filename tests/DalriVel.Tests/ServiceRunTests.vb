@@ -19,7 +19,7 @@ Public Class ServiceRunTests
         server.AddSet(2, 401, 2, "Lorroria DalriVel\old.mpg", 100, expires:="2000-01-01")
         Using install As New Install()
             Dim restore As New List(Of Action) From {
-                Install.SetValue(Registry.CurrentUser, "Software\DalriVel", "Testing", 1),
+                Install.SetValue(Registry.LocalMachine, "Software\DalriVel", "Testing", 1),
                 Install.SetValue(Registry.LocalMachine, "Software\DalriVel", "AccumValue", Nothing),
                 Install.SetValue(Registry.ClassesRoot, IconKey, "", "Lorroria DalriVel.exe,1")}
             Try

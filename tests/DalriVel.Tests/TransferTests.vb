@@ -34,9 +34,10 @@ Public Class TransferTests
     End Function
 
     ''' <summary>Queues one file as the catalogue sync does and runs one transfer of it.</summary>
-    Private Function Transfer(ByVal fileID As Integer, ByVal fileName As String, ByVal partialFile As Byte()) As Object
+    Private Function Transfer(ByVal fileID As Integer, ByVal fileName As String, ByVal partialFile As Byte(), Optional ByVal packetSize As Integer = 4000) As Object
         dbi.DBContentFile(90, New ServerContentFile With {.ContentID = fileID, .FileName = fileName, .DownloadGroupID = 1, .OrderInGroup = 1, .Playorder = 1, .ExpirationDate = #1/1/2099#})
         Dim item As GaltaTo.FileTransfer.FileItem = dbi.GetNextFile()
+        item.PacketSize = packetSize
         item.TempFileName = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         File.WriteAllBytes(item.TempFileName, partialFile)
         Dim fileTransfer As New GaltaTo.FileTransfer With {.CurFile = item}
@@ -59,6 +60,13 @@ Public Class TransferTests
         server.AddSet(92, 401, 92, folder & "\even.mpg", 8000)
         Assert.Equal(4L, Transfer(92, folder & "\even.mpg", {}))
         Assert.Equal(8000, New FileInfo(Path.Combine(Install.TestRoot, folder, "even.mpg")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub BlocksSmallerThan4000BytesRunToTheEndOfTheFile()
+        server.AddSet(94, 401, 94, folder & "\small.mpg", 2500)
+        Assert.Equal(4L, Transfer(94, folder & "\small.mpg", {}, 1000))
+        Assert.Equal(2500, New FileInfo(Path.Combine(Install.TestRoot, folder, "small.mpg")).Length)
     End Sub
 
     <Fact>
