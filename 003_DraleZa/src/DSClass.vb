@@ -87,8 +87,8 @@ Public Class FileSet
     Public Function LoadFileSet(ByVal argFileSetID As Integer, ByVal argApplicationPath As String) As FileSet
         Dim x As Integer
 
+        Dim dbConn As New OleDb.OleDbConnection
         Try
-            Dim dbConn As New OleDb.OleDbConnection
             ' The database file is read from binex, one folder up from argApplicationPath.
             dbConn.ConnectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & argApplicationPath & "\..\binex\dalrivelEX.dsd;Jet OLEDB:Database Password=<database-password>"
             dbConn.Open()
@@ -139,7 +139,9 @@ Public Class FileSet
         Catch
             LastErrorDesc = Err.Description & "; y=" & x.ToString
             LastError = Err.Number
+            dbConn.Close()
         End Try
+        Return Me
     End Function
 End Class
 

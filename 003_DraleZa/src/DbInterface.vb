@@ -42,7 +42,9 @@ Public Class DbInterface
             mycmd = New OleDbCommand(cmdtxt, myconn)
             mydr = mycmd.ExecuteReader
         Catch ex As Exception
-
+            ' Without a reader there are no clicks to add.
+            If myconn IsNot Nothing Then myconn.Close()
+            Exit Sub
         End Try
 
         Do While mydr.Read
@@ -148,7 +150,9 @@ Public Class DbInterface
             mydr = mycmd.ExecuteReader
 
         Catch ex As Exception
-
+            ' Without a reader no file can be checked.
+            myconn.Close()
+            Return False
         End Try
 
         CheckforFilesandReRequest = False
@@ -190,11 +194,11 @@ Public Class DbInterface
                         updatecontentfiles.CommandType = CommandType.Text
                         updatecontentfiles.ExecuteNonQuery()
 
-                        myupdateconn.Close()
                     End If
                 Catch ex As Exception
 
                 End Try
+                myupdateconn.Close()
 
             End If
 
@@ -249,11 +253,15 @@ Public Class DbInterface
             mydr = mycmd.ExecuteReader
 
         Catch ex As Exception
-
+            ' Without a reader no file can be checked.
+            myconn.Close()
+            Return False
         End Try
 
         MissingRequiredFiles = False
         While mydr.Read()
+            ' A set with no content links has no file to look for.
+            If mydr.IsDBNull(mydr.GetOrdinal("FileName")) Then Continue While
             FileName = mydr.GetString(mydr.GetOrdinal("FileName"))
             ' The path is the folder above this assembly's, where the player plays from. For
             ' example, "C:\App\bin\" & "..\" & "video\a.wmv" gives "C:\App\video\a.wmv".
@@ -276,11 +284,10 @@ Public Class DbInterface
                     updatecontentfiles.CommandType = CommandType.Text
                     updatecontentfiles.ExecuteNonQuery()
 
-                    myupdateconn.Close()
-
                 Catch ex As Exception
 
                 End Try
+                myupdateconn.Close()
 
             End If
 
@@ -592,7 +599,11 @@ Public Class DbInterface
         cmdstr = "INSERT INTO ERRORS (SystemID, DalriVelID, ErrorText, ErrorDate) VALUES (" & argsystemID.ToString & "," & argDalriVelID.ToString & ",?,'" & DalriVelTime.ToString & "')"
         cmd = New OleDbCommand(cmdstr, myconn)
         cmd.Parameters.AddWithValue("@ErrorText", argErrorText)
-        cmd.ExecuteNonQuery()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            myconn.Close()
+        End Try
 
     End Sub
     Public Sub AddClick(ByVal argDalriVelID As Integer, ByVal argFileID As Integer, ByVal argfilesetid As Integer)
@@ -753,7 +764,7 @@ Public Class DbInterface
 
         Dim dr As OleDbDataReader
 
-        Dim cmd As OleDBCommand = New OleDBCommand("Select * from globals", conn)
+        Dim cmd As OleDBCommand = New OleDBCommand(mystr, conn)
 
         dr = cmd.ExecuteReader
 
@@ -792,6 +803,8 @@ Public Class DbInterface
         Else
             HowManyActiveChannels = 0
         End If
+        dr.Close()
+        conn.Close()
 
 
     End Function
@@ -816,6 +829,8 @@ Public Class DbInterface
             ' A file set with no row falls back to this fixed image path.
             WhatisImageforLeaveBehind = "images/MediaCenter.jpg"
         End If
+        dr.Close()
+        mypgmconn.Close()
     End Function
     Public Function WhatisURLforLeaveBehind(ByVal argFileSetID As Integer) As String
         Dim cmd As OleDbCommand
@@ -837,6 +852,8 @@ Public Class DbInterface
         Else
             WhatisURLforLeaveBehind = "images/MediaCenter.jpg"
         End If
+        dr.Close()
+        mypgmconn.Close()
     End Function
     Public Function GetDalriVelTime() As DateTime
 
@@ -861,6 +878,8 @@ Public Class DbInterface
         Else
             GetDalriVelTime = Now
         End If
+        dr.Close()
+        mypgmconn.Close()
     End Function
     Public Sub DeleteFileSet(ByVal argfilesetid As Integer)
         Dim cmdstr, connstr As String

@@ -103,6 +103,7 @@ Public Class FileGroup
         Dim ConString As Object
         Dim strConnectionString As String
         Dim db As DbInterface
+        Dim MyCon As OleDbConnection
         il = 0
         Try
             ConString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & argApplicationPath & "\..\binex\" & "dalrivelEX.dsd" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
@@ -110,7 +111,7 @@ Public Class FileGroup
 
             strConnectionString = ConString
 
-            Dim MyCon As New OleDbConnection(strConnectionString)
+            MyCon = New OleDbConnection(strConnectionString)
             MyCon.Open()
             ' Reset only after the connection opens. An open failure leaves them set by the Catch
             ' instead.
@@ -182,6 +183,7 @@ Public Class FileGroup
             LastErrorDesc = Err.Description & "; " & "z=" & il.ToString
             LastError = Err.Number
             db = Nothing
+            If MyCon IsNot Nothing Then MyCon.Close()
         End Try
     End Sub
 

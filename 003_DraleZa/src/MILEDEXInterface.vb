@@ -2,8 +2,8 @@ Imports System.ServiceProcess
 Imports System.Threading
 Public Class MILEDEXInterface
     Public Sub refreshcma()
+        Dim cmacontrol As New ServiceProcess.ServiceController("GaltaTo")
         Try
-            Dim cmacontrol As New ServiceProcess.ServiceController("GaltaTo")
             Dim cntr As Integer
             cmacontrol.Refresh()
             Try
@@ -25,6 +25,8 @@ Public Class MILEDEXInterface
             End While
             cmacontrol.Start()
         Catch
+        Finally
+            cmacontrol.Dispose()
         End Try
     End Sub
 End Class

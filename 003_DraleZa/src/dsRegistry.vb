@@ -21,14 +21,14 @@ Public Class dsRegistry
     Public Const HKEY_PERFORMANCE_DATA As Integer = &H80000004
 
     ''' <summary>
-    ''' Reads under HKEY_CURRENT_USER. A missing key and a missing value both give Nothing
+    ''' Reads under argHive. A missing key and a missing value both give Nothing
     ''' instead of an error.
     ''' </summary>
     Function GetRegistryValue(ByVal argHive As Hive, ByVal argPath As String, ByVal argKey As String) As Object
         Dim myKey As Microsoft.Win32.RegistryKey
 
         Try
-            myKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(argPath, False)
+            myKey = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(argHive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default).OpenSubKey(argPath, False)
             GetRegistryValue = myKey.GetValue(argKey)
             myKey.Close()
         Catch
@@ -44,17 +44,16 @@ Public Class dsRegistry
     End Function
 
     ''' <summary>
-    ''' Writes under HKEY_CURRENT_USER and creates argPath if it is absent. Any failure, such as
+    ''' Writes under argHive and creates argPath if it is absent. Any failure, such as
     ''' denied write access, returns False instead of throwing.
     ''' </summary>
     Function SetRegistryValue(ByVal argHive As Hive, ByVal argPath As String, ByVal argKey As String, ByVal argValue As Object) As Boolean
         Dim myKey As Microsoft.Win32.RegistryKey
 
         Try
-            myKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(argPath, True)
+            myKey = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(argHive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default).OpenSubKey(argPath, True)
             If myKey Is Nothing Then
-                Microsoft.Win32.Registry.CurrentUser.CreateSubKey(argPath)
-                myKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(argPath, True)
+                myKey = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(argHive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default).CreateSubKey(argPath)
             End If
             myKey.SetValue(argKey, argValue)
             myKey.Close()

@@ -155,9 +155,6 @@ Public Class frmChannels
                 End If
 
             End If
-            ' This writes 1 for a checked box and 0 otherwise. Load treats any nonzero enabled
-            ' value as checked.
-            SetChannel(grp.Tag, IIf(grp.Checked = True, 1, 0))
         Next
 
         ' With no box checked, the dialog stays open and no content is expired or restored.
@@ -184,6 +181,12 @@ Public Class frmChannels
 
             End If
         End If
+
+        ' The choice stands now. This writes 1 for a checked box and 0 otherwise. Load treats
+        ' any nonzero enabled value as checked.
+        For Each grp In collectionofcb
+            SetChannel(grp.Tag, IIf(grp.Checked = True, 1, 0))
+        Next
 
         ' Expiry runs before restore. A file linked to both an enabled and a disabled group ends
         ' with Status 0 either way, and Status 4 rows are changed by neither query.
@@ -223,6 +226,7 @@ Public Class frmChannels
             pendingcount = 0
         End If
         drGroups.Close()
+        fGroupCon.Close()
         Return pendingcount
 
     End Function
@@ -257,6 +261,7 @@ Public Class frmChannels
                 CheckChannel = False
             End If
             drGroups.Close()
+            fGroupCon.Close()
 
         Catch
 
@@ -367,6 +372,7 @@ Public Class frmChannels
 
         Catch
         End Try
+        If MyCon IsNot Nothing Then MyCon.Close()
         ' If the query fails before any layout is done, twobeginpoint is still 0 and the button is
         ' placed at Top 0.
         Me.cmdSet.Top = twobeginpoint

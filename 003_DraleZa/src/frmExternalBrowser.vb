@@ -9,10 +9,11 @@ Public Class frmExternalBrowser
         ' The toolbar must exist before Load adds it and reads its size; the form background is
         ' given the toolbar color too.
         tb = New ucExternalBrowserToolbar(argToolbarBackColor)
-        Me.BackColor = argToolbarBackColor
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ' After InitializeComponent, which sets the designer's color.
+        Me.BackColor = argToolbarBackColor
     End Sub
 
     Dim wb As New AxSHDocVw.AxWebBrowser

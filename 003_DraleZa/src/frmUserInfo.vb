@@ -220,6 +220,7 @@ Public Class frmUserInfo
             Return 0
         Else
             Ret = regKey.GetValue(argValueName)
+            regKey.Close()
             If Ret Is Nothing Then
                 Return 0
             End If

@@ -472,6 +472,8 @@ Public Class mediaMenu
 
         For Each mControl In MyCollection
             Me.Controls.Remove(mControl)
+            If TypeOf mControl Is PictureBox AndAlso CType(mControl, PictureBox).Image IsNot Nothing Then CType(mControl, PictureBox).Image.Dispose()
+            mControl.Dispose()
         Next
 
         ' The spacer fills the area below the last header. With five groups it starts at 4 * 18 +
@@ -508,26 +510,29 @@ Public Class mediaMenu
         Dim sqlselect As String
 
         sqlselect = "SELECT GroupID FROM FileGroups where GroupID >= " & Me.mingroupid.ToString & " and GroupID <= " & Me.maxgroupid.ToString & " and enabled = 1 order by GroupID "
-        mySQLCommand = New System.Data.OleDb.OleDbCommand(sqlselect, mySQLConnection)
-        myDataReader = mySQLCommand.ExecuteReader()
+        Try
+            mySQLCommand = New System.Data.OleDb.OleDbCommand(sqlselect, mySQLConnection)
+            myDataReader = mySQLCommand.ExecuteReader()
 
 
-        Dim CurCount As Integer
+            Dim CurCount As Integer
 
-        CurCount = argStartIndex
-        Do While myDataReader.Read
-            ' ReDim Preserve keeps the groups already read.
-            ReDim Preserve FileGroups(CurCount)
-            Dim myFileGroup As New FileGroup
+            CurCount = argStartIndex
+            Do While myDataReader.Read
+                ' ReDim Preserve keeps the groups already read.
+                ReDim Preserve FileGroups(CurCount)
+                Dim myFileGroup As New FileGroup
 
 
-            myFileGroup.LoadFileGroup(myDataReader.GetInt32(myDataReader.GetOrdinal("GroupID")), 0, 2, Me.StartupPath)
-            FileGroups(CurCount) = myFileGroup
-            CurCount = CurCount + 1
-        Loop
+                myFileGroup.LoadFileGroup(myDataReader.GetInt32(myDataReader.GetOrdinal("GroupID")), 0, 2, Me.StartupPath)
+                FileGroups(CurCount) = myFileGroup
+                CurCount = CurCount + 1
+            Loop
 
-        myDataReader.Close()
-        mySQLConnection.Close()
+            myDataReader.Close()
+        Finally
+            mySQLConnection.Close()
+        End Try
     End Sub
 
     Private Sub PictureBoxMouseOver(ByVal sender As Object, ByVal e As System.EventArgs)

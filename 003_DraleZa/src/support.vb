@@ -84,18 +84,20 @@ Module support
 
     Declare Function SHGetPathFromIDList Lib "shell32.dll" Alias "SHGetPathFromIDList" (ByVal pidl As Long, ByVal pszPath As String) As Long
     Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As Long, ByVal nFolder As Long, ByVal pidl As Long) As Long
-    Private Declare Sub SHChangeNotify Lib "shell32.dll" Alias "SHChangeNotify" (ByVal wEventId As Long, ByVal uFlags As Long, ByVal dwItem1 As Long, ByVal dwItem2 As Long)
+    Private Declare Sub SHChangeNotify Lib "shell32.dll" Alias "SHChangeNotify" (ByVal wEventId As Integer, ByVal uFlags As Integer, ByVal dwItem1 As IntPtr, ByVal dwItem2 As IntPtr)
     Private Declare Function SHGetSpecialFolderLocationD Lib "shell32" Alias "SHGetSpecialFolderLocation" (ByVal hwndOwner As Long, ByVal nFolder As Long, ByRef ppidl As Long) As Long
 
     ''' <summary>
     ''' The A aliases are the ANSI entry points, so String arguments are marshalled as ANSI
     ''' text.
     ''' </summary>
-    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Long, ByVal lpSubKey As String, ByVal ulOptions As Long, ByVal samDesired As Long, ByVal phkResult As Long) As Long
-    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal lpReserved As Long, ByVal lpType As Long, ByVal lpData As Long, ByVal lpcbData As Long) As Long
+    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Long, ByVal lpSubKey As String, ByVal ulOptions As Long, ByVal samDesired As Long, ByRef phkResult As Long) As Long
+    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal lpReserved As Long, ByRef lpType As Long, ByVal lpData As String, ByRef lpcbData As Long) As Long
+    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal lpReserved As Long, ByRef lpType As Long, ByRef lpData As Long, ByRef lpcbData As Long) As Long
     Public Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Long) As Long
-    Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal Reserved As Long, ByVal dwType As Long, ByVal lpData As Long, ByVal cbData As Long) As Long
-    Public Declare Function RegCreateKeyEx Lib "advapi32.dll" Alias "RegCreateKeyExA" (ByVal hKey As Long, ByVal lpSubKey As String, ByVal Reserved As Long, ByVal lpClass As String, ByVal dwOptions As Long, ByVal samDesired As Long, ByVal lpSecurityAttributes As Long, ByVal phkResult As Long, ByVal lpdwDisposition As Long) As Long
+    Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal Reserved As Long, ByVal dwType As Long, ByVal lpData As String, ByVal cbData As Long) As Long
+    Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Long, ByVal lpValueName As String, ByVal Reserved As Long, ByVal dwType As Long, ByRef lpData As Long, ByVal cbData As Long) As Long
+    Public Declare Function RegCreateKeyEx Lib "advapi32.dll" Alias "RegCreateKeyExA" (ByVal hKey As Long, ByVal lpSubKey As String, ByVal Reserved As Long, ByVal lpClass As String, ByVal dwOptions As Long, ByVal samDesired As Long, ByVal lpSecurityAttributes As Long, ByRef phkResult As Long, ByRef lpdwDisposition As Long) As Long
     Public Declare Function RegDeleteKey Lib "advapi32.dll" Alias "RegDeleteKeyA" (ByVal hKey As Long, ByVal lpSubKey As String) As Long
     Public Declare Function CopyFile Lib "kernel32" Alias "CopyFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String, ByVal bFailIfExists As Long) As Long
 
@@ -115,8 +117,10 @@ Module support
         Dim newstr As String
 
         iconstr = GetRegStringExDotNet("CLSID\" & argGuid & "\DefaultIcon", "")
-        ' With no comma, ci is 0, so Mid returns the whole string and all of it goes to CInt.
-        ' Trim lets "path, 5" parse.
+        ' A missing key or value gives "", and there is no icon to change. A path with no comma
+        ' names the file's first icon, index 0. Trim lets "path, 5" parse.
+        If iconstr.Length = 0 Then Exit Sub
+        If InStr(iconstr, ",") = 0 Then iconstr = iconstr & ",0"
         ci = InStr(iconstr, ",")
         index = CInt(Trim(Mid(iconstr, ci + 1)))
         ' When the index already matches, returning here skips both the write and the desktop
@@ -314,7 +318,7 @@ Module support
         Else
             Dim o As Object
             o = key2.GetValue(argValueName)
-            returnValue = o.ToString
+            returnValue = Convert.ToString(o)
         End If
 
         Return returnValue
@@ -335,7 +339,7 @@ Module support
         Else
             Dim o As Object
             o = key2.GetValue(argValueName)
-            returnValue = o.ToString
+            returnValue = Convert.ToString(o)
         End If
 
         Return returnValue
@@ -355,7 +359,7 @@ Module support
         Else
             Dim o As Object
             o = key2.GetValue(argValueName)
-            returnValue = o.ToString
+            returnValue = Convert.ToString(o)
         End If
 
         Return returnValue
@@ -441,7 +445,7 @@ Module support
     Public Sub RefreshDeskTop()
         ' &H8000000 is SHCNE_ASSOCCHANGED. Sent with no items, it makes the shell rebuild its
         ' icons, so a changed DefaultIcon index shows.
-        SHChangeNotify(&H8000000, 0, 0, 0)
+        SHChangeNotify(&H8000000, 0, IntPtr.Zero, IntPtr.Zero)
     End Sub
 
 End Module

@@ -246,6 +246,8 @@ Public Class ucMediaPlayer
     Dim Testing As Boolean
     Dim MM As mediaMenu
     Private Sub ucMediaPlayer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Read first: the restart check below skips its periodic launch when testing.
+        Testing = IsTesting()
         CheckMILEDEXStatusandRestart()
         Dim x As dsRegistry
         Dim registered As Long
@@ -279,7 +281,6 @@ Public Class ucMediaPlayer
 
 
         LeaveBehindID = 0
-        Testing = IsTesting()
         Dim zz As New DbInterface(ConnectionString)
         ' True selects the content error image. The folder passed is the parent of StartupPath,
         ' the same folder LoadMediaPlayers uses for local files.
@@ -498,6 +499,7 @@ skipwaiting:
 
                     Catch ex As Exception
                         MsgBox(Err.Description)
+                        Continue For
                     End Try
                 Else
                     ' StreamFlag ends up reflecting only the last playable item. For example, a
@@ -967,7 +969,9 @@ skipwaiting:
                 ' The image path is relative to StartupPath. If the lookup or the load fails, the
                 ' previous image is kept.
                 imageFileName = Trim(o.WhatisImageforLeaveBehind(LeaveBehindID))
+                Dim oldImage As Image = Me.picStartup.Image
                 Me.picStartup.Image = New Bitmap(Me.StartupPath + "/" & imageFileName)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 Me.picStartup.Visible = True
 
 

@@ -29,7 +29,7 @@ Partial Public Class ucSurvey
         Me.Width = Me.ParentForm.Width
         Me.Height = Me.ParentForm.Height
         Me.Controls.Add(mylbl)
-        mylbl.Top = Me.Top + 20
+        mylbl.Top = 20
         ' Leaves a 20-pixel margin on each side, so a 472-wide control gets a 432-wide label.
         mylbl.Width = Me.Width - 40
         mylbl.Left = 20
@@ -46,7 +46,7 @@ Partial Public Class ucSurvey
     Private Sub CMBAddItems(ByVal argCombo As ComboBox, ByVal argText As String, ByVal argValue As Integer)
         Dim myitem As New ComboBox
         myitem.Text = argText
-        argCombo.Items.Add(myitem)
+        argCombo.Items.Add(myitem.Text)
     End Sub
 
     Private Sub butEnter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butEnter.Click

@@ -51,23 +51,26 @@ Public Class ucVideoArchive
         ' positions follow GroupID order.
         Dim strSQLAllVideosText As String = "SELECT GroupID FROM FileGroups where GroupID >= 401 and GroupID <= 495 and enabled = 1 order by GroupID "
 
-        Dim cmdGetAllVideos As New OleDb.OleDbCommand(strSQLAllVideosText, conAllVideos)
-        Dim rdrAllVideos As OleDb.OleDbDataReader = cmdGetAllVideos.ExecuteReader()
+        Try
+            Dim cmdGetAllVideos As New OleDb.OleDbCommand(strSQLAllVideosText, conAllVideos)
+            Dim rdrAllVideos As OleDb.OleDbDataReader = cmdGetAllVideos.ExecuteReader()
 
-        Dim i As Integer = 0
-        Do While rdrAllVideos.Read()
-            ' The array grows by one per row. With no rows FileGroupsArchive stays Nothing, which
-            ' DisPlayArchive checks before looping.
-            ReDim Preserve FileGroupsArchive(i)
-            Dim fg As New FileGroup
-            fg.LoadFileGroup(rdrAllVideos.GetInt32(rdrAllVideos.GetOrdinal("GroupID")), 0, 2, Application.StartupPath)
-            FileGroupsArchive(i) = fg
+            Dim i As Integer = 0
+            Do While rdrAllVideos.Read()
+                ' The array grows by one per row. With no rows FileGroupsArchive stays Nothing, which
+                ' DisPlayArchive checks before looping.
+                ReDim Preserve FileGroupsArchive(i)
+                Dim fg As New FileGroup
+                fg.LoadFileGroup(rdrAllVideos.GetInt32(rdrAllVideos.GetOrdinal("GroupID")), 0, 2, Application.StartupPath)
+                FileGroupsArchive(i) = fg
 
 
-            i = i + 1
-        Loop
-        rdrAllVideos.Close()
-        conAllVideos.Close()
+                i = i + 1
+            Loop
+            rdrAllVideos.Close()
+        Finally
+            conAllVideos.Close()
+        End Try
 
     End Sub
     Private Sub DisPlayArchive()
@@ -76,8 +79,8 @@ Public Class ucVideoArchive
         End If
         Dim i As Integer
 
-        ' Group headers stack 20 pixels apart from Top 0, and each is 15 high, leaving a 5-pixel
-        ' gap. The third group sits at Top 40.
+        ' Group headers, each followed by its sets' labels, stack 20 pixels apart from Top 0, and
+        ' each is 15 high, leaving a 5-pixel gap.
         For Each fg As FileGroup In FileGroupsArchive
             ' For each file group add a file group header
             Dim lb As New Label
@@ -100,8 +103,9 @@ Public Class ucVideoArchive
                 For Each set1 As FileSet In fg.FileSets
                     Dim lb1 As New Label
                     lb1.Text = set1.Name & " - " & set1.GroupID.ToString
-                    ' x restarts at 0 for every group, and set labels also step 20 pixels.
-                    lb1.Top = x
+                    ' Set labels step 20 pixels below their group's header.
+                    i = i + 20
+                    lb1.Top = i
                     lb1.Height = 15
                     lb1.Left = 20
                     lb1.Width = 200

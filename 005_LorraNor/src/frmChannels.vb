@@ -96,8 +96,7 @@ Public Class frmChannels
         End If
 
         ' Flags are stored as 1 or 0. ExpireNonselectedContent matches enabled = 1 and enabled = 0
-        ' exactly, so no other value may be written. Only groups 301 to 303 are written; the rows
-        ' for 206 to 208 keep their stored flags.
+        ' exactly, so no other value may be written.
         SetChannel(301, CInt(IIf(chkChannel1.Checked = True, 1, 0)))
         SetChannel(302, CInt(IIf(chkChannel2.Checked = True, 1, 0)))
         SetChannel(303, CInt(IIf(chkChannel3.Checked = True, 1, 0)))
@@ -121,12 +120,13 @@ Public Class frmChannels
         Dim oConnection As New OleDbConnection(sConnection)
         oConnection.Open()
         Dim sSQL As String = "SELECT Count(ContentLink.FileSetID) AS fCount"
-        sSQL = sSQL & " FROM (FileGroups INNER JOIN Filesets ON FileGroups.GroupID = Filesets.GroupID) INNER JOIN ContentLink ON Filesets.FileSetID = ContentLink.FileSetID"
+        sSQL = sSQL & " FROM ((FileGroups INNER JOIN Filesets ON FileGroups.GroupID = Filesets.GroupID) INNER JOIN ContentLink ON Filesets.FileSetID = ContentLink.FileSetID)"
+        sSQL = sSQL & " INNER JOIN ContentFiles ON ContentLink.ContentFileID = ContentFiles.FileID"
+        sSQL = sSQL & " WHERE ContentFiles.Status=0"
         sSQL = sSQL & " GROUP BY FileGroups.GroupID"
-        sSQL = sSQL & " HAVING (((FileGroups.GroupID)=" & argChannel.ToString() & ") AND ((Count(ContentLink.FileSetID)) In (SELECT ContentLink.FileSetID"
-        sSQL = sSQL & " FROM ContentLink INNER JOIN ContentFiles ON ContentLink.ContentFileID = ContentFiles.FileID"
-        sSQL = sSQL & " WHERE ContentFiles.Status=0)))"
+        sSQL = sSQL & " HAVING (((FileGroups.GroupID)=?))"
         Dim oCommand As New OleDbCommand(sSQL, oConnection)
+        oCommand.Parameters.AddWithValue("@GroupID", argChannel)
         Dim oReader As OleDbDataReader = oCommand.ExecuteReader()
         Dim nCount As Integer = 0
         If oReader.Read() Then
@@ -135,6 +135,7 @@ Public Class frmChannels
             CheckForPendingDownloads = 0
         End If
         oReader.Close()
+        oConnection.Close()
 
     End Function
 
@@ -144,10 +145,10 @@ Public Class frmChannels
     ''' </summary>
     Private Function CheckChannel(ByVal argGroup As Integer) As Boolean
         Dim sConnection As String = Globals.gConnectionString
+        Dim oConnection As New OleDbConnection(sConnection)
         Try
 
 
-            Dim oConnection As New OleDbConnection(sConnection)
             oConnection.Open()
             Dim sSQL As String = "SELECT enabled from FileGroups where GroupID = " & argGroup.ToString
             Dim oCommand As New OleDbCommand(sSQL, oConnection)
@@ -166,6 +167,7 @@ Public Class frmChannels
         Catch
             CheckChannel = False
         End Try
+        oConnection.Close()
     End Function
 
     ''' <summary>
@@ -190,6 +192,7 @@ Public Class frmChannels
         Dim sSQL As String = "Update FileGroups set enabled = " & argValue.ToString & " where GroupID = " & argGroupID.ToString
         Dim oCommand As New OleDbCommand(sSQL, oConnection)
         oCommand.ExecuteNonQuery()
+        oConnection.Close()
     End Sub
     ''' <summary>
     ''' Sets Status 11 on files with Status 0 that are linked to a disabled group. A file that is
@@ -198,8 +201,8 @@ Public Class frmChannels
     ''' </summary>
     Private Sub ExpireNonselectedContent()
         Dim sConnection As String = Globals.gConnectionString
+        Dim oConnection As New OleDbConnection(sConnection)
         Try
-            Dim oConnection As New OleDbConnection(sConnection)
             oConnection.Open()
             Dim sSql As String = ""
             sSql = sSql & " UPDATE ContentFiles INNER JOIN ((ContentLink INNER JOIN Filesets ON ContentLink.FileSetID = Filesets.FileSetID) INNER JOIN FileGroups ON Filesets.GroupID = FileGroups.GroupID) ON ContentFiles.FileID = ContentLink.ContentFileID SET ContentFiles.Status = 11"
@@ -210,6 +213,7 @@ Public Class frmChannels
             oCommand.ExecuteNonQuery()
         Catch
         End Try
+        oConnection.Close()
     End Sub
 
 

@@ -184,8 +184,8 @@ Public Class frmMaster
         Me.MP.Left = 5
         ' With the defaults, this is 800 - 20 = 780.
         Me.MP.Width = Me.Width - 20
-        ' With the defaults, this is 600 - 118 + 20 = 502.
-        Me.MP.Height = Me.Height - Me.MP.Top + 20
+        ' The rest of the client area below the header.
+        Me.MP.Height = Me.ClientSize.Height - Me.MP.Top
     End Sub
 
     ' ********************************************************************************

@@ -279,6 +279,7 @@ Public Class ucLorroriaHeader
 
         ' Help is modal and opens a local help.htm from the startup folder.
         ExtBrowserForm.ShowDialog()
+        ExtBrowserForm.Dispose()
     End Sub
 
     Private Sub ResizeTop()

@@ -43,9 +43,32 @@ Public Class ChannelDialogTests
     End Sub
 
     <Fact>
+    Public Sub TheEditChannelsDialogSavesNoFlagsWhenNoChannelIsChosen()
+        Using dialog As New DraleZa.frmChannels(connection, 401, 498, Color.Black, Color.White)
+            dialog.Show()
+            For Each box As CheckBox In Install.AllControls(dialog).OfType(Of CheckBox)()
+                box.Checked = False
+            Next
+            ' The message that refuses the choice is answered with its OK button.
+            Dim answer As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler answer.Tick, Sub()
+                                        For Each shown As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            Install.AllControls(shown).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                        Next
+                                    End Sub
+            answer.Start()
+            Install.AllControls(dialog).OfType(Of Button)().First(Function(b) b.Name = "cmdSet").PerformClick()
+            answer.Dispose()
+        End Using
+        Assert.Equal(New Object() {1L, 0L}, Install.Sql(database, "SELECT enabled FROM FileGroups WHERE GroupID IN (401, 402) ORDER BY GroupID").ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ThePlayersChannelDialogWritesFlagsAndExpiresContent()
         GetType(LorraNor.frmChannels).Assembly.GetType("LorraNor.Globals").GetField("gConnectionString").SetValue(Nothing, connection)
         Using dialog As New LorraNor.frmChannels()
+            ' Files 12 and 14 wait for download in channel 402.
+            Assert.Equal(2, Invoke(dialog, "CheckForPendingDownloads", 402))
             Invoke(dialog, "SetChannel", 401, 0)
             Invoke(dialog, "SetChannel", 402, 1)
             Assert.False(CBool(Invoke(dialog, "CheckChannel", 401)))

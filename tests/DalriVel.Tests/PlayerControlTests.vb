@@ -75,4 +75,19 @@ Public Class PlayerControlTests
         restore.ForEach(Sub(r) r())
     End Sub
 
+    <Fact>
+    Public Sub TheIconIndexIsAddedToAPathWithoutOneAndAMissingKeyIsLeftAlone()
+        Const guid As String = "{5e0b7a4c-2d9e-4b8e-9c41-1f1a7c3d2b60}"
+        Dim update As MethodInfo = GetType(DraleZa.IconManager).Assembly.GetType("DraleZa.support").GetMethod("UpdateDesktopIconEX")
+        update.Invoke(Nothing, {44444L, guid, 1L, 0L})
+        Assert.Null(Registry.ClassesRoot.OpenSubKey("CLSID\" & guid))
+        Try
+            Install.SetValue(Registry.ClassesRoot, "CLSID\" & guid & "\DefaultIcon", "", "player.exe")
+            update.Invoke(Nothing, {44444L, guid, 1L, 0L})
+            Assert.Equal("player.exe,1", Install.Value(Registry.ClassesRoot, "CLSID\" & guid & "\DefaultIcon", ""))
+        Finally
+            Registry.ClassesRoot.DeleteSubKeyTree("CLSID\" & guid, False)
+        End Try
+    End Sub
+
 End Class

@@ -45,6 +45,20 @@ Public Class PlayerDatabaseTests
 
         Content("required.jpg")
         Assert.False(db.CheckforRequiredFiles(499))
+        ' A set with no content links has no file to miss.
+        Sql("INSERT INTO FileSets (FileSetID, GroupID) VALUES (6, 499)")
+        Assert.False(db.CheckforRequiredFiles(499))
+    End Sub
+
+    <Fact>
+    Public Sub TheChannelListReadsTheGroupsInItsRange()
+        db.AddFileGroups(401, "Music Videos", "MusicVideos.jpg", 1)
+        db.AddFileGroups(499, "REQUIRED", "REQUIRED", 1)
+        Dim reader = db.EditChannelsSelectDR(401, 498)
+        Assert.True(reader.Read())
+        Assert.Equal(401, reader.GetInt32(reader.GetOrdinal("GroupID")))
+        Assert.False(reader.Read())
+        reader.Close()
     End Sub
 
     <Fact>
