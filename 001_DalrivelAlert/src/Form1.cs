@@ -254,7 +254,7 @@ namespace DalrivelAlert
 			if(regKey.OpenSubKey("SOFTWARE\\DalriVel") == null)
 			{
 				directoryName = @"c:\Program Files\Dalrivel\binex";
-				regKey.CreateSubKey("SOFTWARE\\DalriVel");
+				regKey.CreateSubKey("SOFTWARE\\DalriVel").Close();
 				regKey = regKey.OpenSubKey("SOFTWARE\\DalriVel", true);
 				regKey.SetValue("GlobalAlertPollingDirectory", directoryName);
 			}
@@ -271,6 +271,7 @@ namespace DalrivelAlert
 					directoryName = regKey.GetValue("GlobalAlertPollingDirectory").ToString();
 				}
 			}
+			regKey.Close();
 			return directoryName;
 		}
 
@@ -351,7 +352,7 @@ namespace DalrivelAlert
 			bool result = false;
 			if(regKey.OpenSubKey("SOFTWARE\\DalriVel\\" + DSID) == null)
 			{
-				regKey.CreateSubKey("SOFTWARE\\DalriVel\\" + DSID);
+				regKey.CreateSubKey("SOFTWARE\\DalriVel\\" + DSID).Close();
 				regKey = regKey.OpenSubKey("SOFTWARE\\DalriVel\\" + DSID, true);
 				regKey.SetValue("AlertEnabled", 1);
 				result = true;
@@ -375,6 +376,7 @@ namespace DalrivelAlert
 					result = false;
 				}
 			}
+			regKey.Close();
 			return result;
 		}
 

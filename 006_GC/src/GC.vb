@@ -62,9 +62,10 @@ Partial Public Class GC
 
             VB.FileSystem.Rename(Path & "\" & "dalrivelEX.mdb", OldFileName)
             ' The timestamped copy is deleted only after the compacted file takes the original
-            ' name, so any earlier failure leaves it as the surviving data.
+            ' name; after any earlier failure the Catch gives it back that name.
             VB.FileSystem.Kill(NewFileName)
         Catch ex As Exception
+            If Not System.IO.File.Exists(OldFileName) AndAlso System.IO.File.Exists(NewFileName) Then VB.FileSystem.Rename(NewFileName, OldFileName)
         End Try
     End Sub
 End Class

@@ -21,14 +21,14 @@ Partial Public Class Form1
     End Sub
 
     <DllImport("shell32.dll")> _
-    Private Shared Sub SHChangeNotify(ByVal wE As Int64, ByVal wF As Int64, ByVal dwItem1 As Int64, ByVal dwItem2 As Int64)
+    Private Shared Sub SHChangeNotify(ByVal wE As Int32, ByVal wF As Int32, ByVal dwItem1 As IntPtr, ByVal dwItem2 As IntPtr)
     End Sub
 
 
     Public Sub ChangeDeskTop()
         ' &H8000000 is SHCNE_ASSOCCHANGED, which tells the shell associations changed so icons
         ' refresh.
-        SHChangeNotify(&H8000000L, 0L, 0L, 0L)
+        SHChangeNotify(&H8000000, 0, IntPtr.Zero, IntPtr.Zero)
     End Sub
 
 End Class
