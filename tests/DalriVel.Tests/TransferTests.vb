@@ -86,6 +86,8 @@ Public Class TransferTests
 
             ' Any build whose file version is higher than the running one's.
             File.Copy("/usr/lib/mono/4.5/sn.exe", Path.Combine(server.Content, "GaltaTo.exe"))
+            ' A larger file from an earlier update is replaced whole.
+            File.WriteAllBytes(written, New Byte(1000000) {})
             getNew.Invoke(New GaltaTo.GaltaTo(), Nothing)
             Assert.Equal(File.ReadAllBytes(Path.Combine(server.Content, "GaltaTo.exe")), File.ReadAllBytes(written))
         Finally
