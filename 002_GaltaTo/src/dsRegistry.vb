@@ -50,12 +50,13 @@ Public Class dsRegistry
         Dim reg As RegistryKey
 
         Try
-            reg = RegistryKey.OpenBaseKey(CType(argHive, RegistryHive), RegistryView.Default).OpenSubKey(argPath, True)
+            Dim root As RegistryKey = RegistryKey.OpenBaseKey(CType(argHive, RegistryHive), RegistryView.Default)
+            reg = root.OpenSubKey(argPath, True)
 
             ' OpenSubKey returns Nothing for a missing key. CreateSubKey makes it and returns it
             ' writable, as SetValue needs.
             If reg Is Nothing Then
-                reg = RegistryKey.OpenBaseKey(CType(argHive, RegistryHive), RegistryView.Default).CreateSubKey(argPath)
+                reg = root.CreateSubKey(argPath)
             End If
 
             reg.SetValue(argKey, argValue)

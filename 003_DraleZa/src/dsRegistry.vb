@@ -51,9 +51,10 @@ Public Class dsRegistry
         Dim myKey As Microsoft.Win32.RegistryKey
 
         Try
-            myKey = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(argHive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default).OpenSubKey(argPath, True)
+            Dim root As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(argHive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default)
+            myKey = root.OpenSubKey(argPath, True)
             If myKey Is Nothing Then
-                myKey = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(argHive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default).CreateSubKey(argPath)
+                myKey = root.CreateSubKey(argPath)
             End If
             myKey.SetValue(argKey, argValue)
             myKey.Close()
