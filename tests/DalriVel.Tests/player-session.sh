@@ -4,10 +4,12 @@
 # and answers its message, deletes the video (Yes), types an address and Enter, clicks Home, then
 # Web. Screenshots and what was seen go to the install folder.
 #   player-session.sh INSTALL_ROOT [look]   (look: only start it and take started.png)
+# Look waits for the updaters that the player started to end before the screen goes away.
 set -u
 cd "$1/Lorroria DalriVel"
 if [ "${2:-}" = look ]; then
-  exec xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '"./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../player.log 2>&1 & sleep 12; import -window root ../started.png; kill $!'
+  exec xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '"./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../player.log 2>&1 & sleep 12; import -window root ../started.png; kill $!
+    for _ in $(seq 60); do pgrep -f "$PWD/../binex/DalriVelRNA.exe" > /dev/null || break; sleep 1; done'
 fi
 xvfb-run -a -s "-screen 0 1280x1024x24" bash -c '
   "./Lorroria DalriVel" "Lorroria DalriVel.exe" > ../player.log 2>&1 &
