@@ -251,7 +251,8 @@ namespace DalrivelAlert
 			// runs read the stored value. Writing under LocalMachine needs rights to that hive.
 			RegistryKey regKey = Registry.LocalMachine;
 			string directoryName = "";
-			if(regKey.OpenSubKey("SOFTWARE\\DalriVel") == null)
+			RegistryKey existingKey = regKey.OpenSubKey("SOFTWARE\\DalriVel");
+			if(existingKey == null)
 			{
 				directoryName = @"c:\Program Files\Dalrivel\binex";
 				regKey.CreateSubKey("SOFTWARE\\DalriVel").Close();
@@ -260,6 +261,7 @@ namespace DalrivelAlert
 			}
 			else
 			{
+				existingKey.Close();
 				regKey = regKey.OpenSubKey("SOFTWARE\\DalriVel", true);
 				if(regKey.GetValue("GlobalAlertPollingDirectory") == null)
 				{
@@ -350,7 +352,8 @@ namespace DalrivelAlert
 		{
 			RegistryKey regKey = Registry.CurrentUser;
 			bool result = false;
-			if(regKey.OpenSubKey("SOFTWARE\\DalriVel\\" + DSID) == null)
+			RegistryKey existingKey = regKey.OpenSubKey("SOFTWARE\\DalriVel\\" + DSID);
+			if(existingKey == null)
 			{
 				regKey.CreateSubKey("SOFTWARE\\DalriVel\\" + DSID).Close();
 				regKey = regKey.OpenSubKey("SOFTWARE\\DalriVel\\" + DSID, true);
@@ -359,6 +362,7 @@ namespace DalrivelAlert
 			}
 			else
 			{
+				existingKey.Close();
 				regKey = regKey.OpenSubKey("SOFTWARE\\DalriVel\\" + DSID, true);
 				if(regKey.GetValue("AlertEnabled") == null)
 				{

@@ -44,9 +44,9 @@ Partial Public Class ucSurvey
 
     End Sub
     Private Sub CMBAddItems(ByVal argCombo As ComboBox, ByVal argText As String, ByVal argValue As Integer)
-        Dim myitem As New ComboBox
-        myitem.Text = argText
-        argCombo.Items.Add(myitem.Text)
+        Dim myitem As New KeyValuePair(Of String, Integer)(argText, argValue)
+        argCombo.DisplayMember = "Key"
+        argCombo.Items.Add(myitem)
     End Sub
 
     Private Sub butEnter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butEnter.Click
