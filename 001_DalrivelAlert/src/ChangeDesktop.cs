@@ -1,5 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
+using static DalrivelAlert.RegistryData;
 
 namespace ChangeDesktop
 {
@@ -9,12 +10,11 @@ namespace ChangeDesktop
 	public class Update
 	{
 		[DllImport("shell32.dll")]
-		static extern void SHChangeNotify(int wEventId, int uFlags, IntPtr dwItem1, IntPtr dwItem2);
+		static extern void SHChangeNotify(SHCNE wEventId, SHCNF uFlags, IntPtr dwItem1, IntPtr dwItem2);
 
 		public void ChangeDeskTop()
 		{
-			// 0x08000000 is SHCNE_ASSOCCHANGED.
-			SHChangeNotify(0x08000000, 0, IntPtr.Zero, IntPtr.Zero);
+			SHChangeNotify(SHCNE.SHCNE_ASSOCCHANGED, SHCNF.SHCNF_IDLIST, IntPtr.Zero, IntPtr.Zero);
 		}
 	}
 }

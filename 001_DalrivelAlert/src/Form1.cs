@@ -189,7 +189,7 @@ namespace DalrivelAlert
 	{
 		private string DSID = "";
 		private string AlertFile = "";
-		private bool DesktopReferesh = false;
+		private bool DesktopRefresh = false;
 
 
 		[ DllImport( "shell32.dll" ) ]
@@ -312,8 +312,8 @@ namespace DalrivelAlert
 				String[] sArray = line.Split(new Char[] {'='});
 				if(sArray != null && sArray.Length > 1)
 				{
-					String key = sArray[0].ToString();
-					String value = sArray[1].ToString();
+					String key = sArray[0];
+					String value = sArray[1];
 					if(key.ToLower().Equals("dsid"))
 					{
 						this.DSID = value;
@@ -326,11 +326,11 @@ namespace DalrivelAlert
 					{
 						if(value.ToLower().Equals("true"))
 						{
-							DesktopReferesh = true;
+							DesktopRefresh = true;
 						}
 						else
 						{
-							DesktopReferesh = false;
+							DesktopRefresh = false;
 						}
 					}
 				}
@@ -386,11 +386,9 @@ namespace DalrivelAlert
 
 		public void UpdateDesktop()
 		{
-			if(DesktopReferesh)
+			if(DesktopRefresh)
 			{
-				ChangeDesktop.Update ud = new ChangeDesktop.Update();
-				ud.ChangeDeskTop();
-				ud = null;
+				new ChangeDesktop.Update().ChangeDeskTop();
 			}
 		}
 	}
