@@ -36,13 +36,11 @@ Partial Public Class GC
         Dim OldFileName As String
         Dim NewFileName As String
         Dim FileName As String
-        Dim TimeStnap As String
+        Dim TimeStamp As String
         Dim engine As DBEngine
         Dim m As [Module]
-        Dim fvi As FileVersionInfo
 
         m = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
-        fvi = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
 
         Path = m.FullyQualifiedName.Replace(m.Name, "")
 
@@ -50,8 +48,8 @@ Partial Public Class GC
         FileName = System.IO.Path.GetFileNameWithoutExtension(OldFileName)
 
         Try
-            TimeStnap = Format(Now, "MMddyyyyHHmmss")
-            NewFileName = Path & "\" & FileName & TimeStnap & ".mdb"
+            TimeStamp = Format(Now, "MMddyyyyHHmmss")
+            NewFileName = Path & "\" & FileName & TimeStamp & ".mdb"
             ' Renaming first frees the original name; if this fails, nothing else runs.
             VB.FileSystem.Rename(OldFileName, NewFileName)
 

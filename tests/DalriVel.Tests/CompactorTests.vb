@@ -1,4 +1,4 @@
-''' <summary>C1: GC compacts the database beside it and keeps its rows.</summary>
+''' <summary>GC compacts the database beside it and keeps its rows.</summary>
 Public Class CompactorTests
 
     <Fact>
