@@ -21,7 +21,7 @@ Partial Public Class Form1
     End Sub
 
     <DllImport("shell32.dll")> _
-    Private Shared Sub SHChangeNotify(ByVal wE As Int32, ByVal wF As Int32, ByVal dwItem1 As IntPtr, ByVal dwItem2 As IntPtr)
+    Private Shared Sub SHChangeNotify(ByVal wEventId As Int32, ByVal uFlags As Int32, ByVal dwItem1 As IntPtr, ByVal dwItem2 As IntPtr)
     End Sub
 
 
