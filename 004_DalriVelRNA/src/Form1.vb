@@ -85,7 +85,7 @@ Public Class Form1
     Private Sub StopMILEDEX()
 
         Dim sc As ServiceController = New ServiceController("GaltaTo")
-        Dim ints As Int32
+        Dim polls As Int32
 
         sc.Refresh()
 
@@ -96,14 +96,14 @@ Public Class Form1
 
         sc.Refresh()
 
-        ' Polls once a second and gives up after about 31 seconds (ints 0 to 31), carrying on even
+        ' Polls once a second and gives up after about 31 seconds (polls 0 to 31), carrying on even
         ' if the service has not stopped.
         Do While Not sc.Status = ServiceControllerStatus.Stopped
 
             System.Threading.Thread.Sleep(1000)
-            ints = ints + 1
+            polls = polls + 1
 
-            If ints > 30 Then Exit Do
+            If polls > 30 Then Exit Do
 
             sc.Refresh()
 

@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>U1: the updater stops the service, replaces the service and the alert poller from
+''' <summary>The updater stops the service, replaces the service and the alert poller from
 ''' their .tmp files, and starts both again.</summary>
 Public Class UpdaterTests
 
