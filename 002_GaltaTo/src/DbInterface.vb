@@ -193,10 +193,7 @@ Public Class DbInterface
     End Function
 
     Private Function DBThis()
-        Dim MyConnString As String
-        MyConnString = Me.connectionString
-
-        Dim MyConn As New OleDbConnection(MyConnString)
+        Dim MyConn As New OleDbConnection(connectionString)
         MyConn.Open()
 
         Dim MyCmd As OleDbCommand
@@ -219,8 +216,7 @@ Public Class DbInterface
 
     Public Sub UpdateCurrentTime(ByVal argCurrentTime As DateTime)
         Try
-            Dim myConnString As String = Me.connectionString
-            Dim myConn As New OleDbConnection(myConnString)
+            Dim myConn As New OleDbConnection(connectionString)
             myConn.Open()
             Dim myCmd As OleDbCommand
             Dim tsql As String
@@ -320,8 +316,6 @@ Public Class DbInterface
         'Execute the database command,
         'setting a datareader to the result
         DR = MyCmd.ExecuteReader()
-        Dim counter As Integer
-        counter = 0
         If DR.Read Then
             FileSetExists = True
         Else
@@ -401,8 +395,6 @@ Public Class DbInterface
         'Execute the database command,
         'setting a datareader to the result
         DR = MyCmd.ExecuteReader()
-        Dim counter As Integer
-        counter = 0
         If DR.Read Then
             ContentFileExists = True
         Else
@@ -436,8 +428,6 @@ Public Class DbInterface
             'Execute the database command,
             'setting a datareader to the result
             DR = MyCmd.ExecuteReader()
-            Dim counter As Integer
-            counter = 0
             If DR.Read Then
                 FileLinkFileExists = True
             Else
@@ -470,12 +460,6 @@ Public Class DbInterface
             'ArgFI is a maximized contentfile from the  filegroup
             '   
 
-            ' Get the current version of the client
-            Dim m As [Module]
-            Dim locVersion As FileVersionInfo
-            m = System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0)
-            locVersion = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
-            Dim strPath As String = m.FullyQualifiedName.Replace(m.Name, "")
             '**********************
             'see if the file Exists
             If ContentFileExists(argFI.ContentID) Then
@@ -533,7 +517,6 @@ Public Class DbInterface
             Else
                 'insert a FileItem object into the database
 
-                tsql = ""
                 tsql = "Insert Into ContentLink (FileSetID, ContentFileID, PlayOrder, AllowControls, SecondaryContentFileID)"
                 tsql = tsql & " VALUES ("
 
@@ -602,8 +585,6 @@ Public Class DbInterface
             MyCmd = New OleDbCommand(tsql, MyConn)
             MyCmd.CommandType = CommandType.Text
             DR = MyCmd.ExecuteReader
-            Dim counter As Integer
-            counter = 0
             If DR.Read Then
                 ' we found a file that is not finished tranfering
                 FileSetFinished = False
@@ -656,8 +637,6 @@ Public Class DbInterface
             'Execute the database command,
             'setting a datareader to the result
             DR = MyCmd.ExecuteReader()
-            Dim counter As Integer
-            counter = 0
             If DR.Read Then
                 '***************************
                 'the one and only fileset id for the add
@@ -683,9 +662,7 @@ Public Class DbInterface
         'Constructor
         'set the connection string for the Jet access db
         Dim m As [Module]
-        Dim fv As FileVersionInfo
         m = [Assembly].GetExecutingAssembly().GetModules()(0)
-        fv = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
         Dim strPath As String = m.FullyQualifiedName.Replace(m.Name, "")
 
         connectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & strPath & "dalrivelex.dsd;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
@@ -761,8 +738,6 @@ Public Class DbInterface
             MyConn.Close()
             MyConn = Nothing
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
 
         End Try
 
@@ -770,8 +745,6 @@ Public Class DbInterface
             MyConn.Close()
 
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
     End Sub
 
@@ -793,16 +766,12 @@ Public Class DbInterface
             MyConn.Close()
             MyConn = Nothing
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
 
         Try
             MyConn.Close()
 
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
     End Sub
 
@@ -851,8 +820,6 @@ Public Class DbInterface
             MyConn = Nothing
 
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
 
         '********************************
@@ -877,8 +844,6 @@ Public Class DbInterface
             MyConn = Nothing
 
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
 
         '******************************************************************
@@ -905,8 +870,6 @@ Public Class DbInterface
             MyConn = Nothing
 
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
     End Sub
 
@@ -929,8 +892,6 @@ Public Class DbInterface
             MyCmd.ExecuteNonQuery()
 
         Catch ex As Exception
-            Dim myerror As Exception
-            myerror = ex
         End Try
 
         ' Create the table again
@@ -1227,10 +1188,7 @@ Public Class DbInterface
 
         Try
             Dim MyCmd As OleDbCommand
-            Dim tsql As String
-
-            tsql = argSQLText
-            MyCmd = New OleDbCommand(tsql, MyConn)
+            MyCmd = New OleDbCommand(argSQLText, MyConn)
             MyCmd.CommandType = CommandType.Text
             MyCmd.ExecuteNonQuery()
             MyConn.Close()
@@ -1372,9 +1330,7 @@ Public Class DbInterface
         'Given information, it inserts the information into thedatabase
 
 
-        Dim MyConnString As String
-        MyConnString = Me.connectionString
-        Dim MyConn As New OleDbConnection(MyConnString)
+        Dim MyConn As New OleDbConnection(connectionString)
         MyConn.Open()
         Dim MyCmd As OleDbCommand
 
@@ -1397,9 +1353,7 @@ Public Class DbInterface
     Public Sub SetCopyPendingtoPending()
         ' finds all the files with copy pending as a status
         ' and sets their status back to downloading-not started
-        Dim MyConnString As String
-        MyConnString = Me.connectionString
-        Dim MyConn As New OleDbConnection(MyConnString)
+        Dim MyConn As New OleDbConnection(connectionString)
         MyConn.Open()
 
 
@@ -1414,8 +1368,6 @@ Public Class DbInterface
             MyCmd = New OleDbCommand(tsql, MyConn)
             MyCmd.ExecuteNonQuery()
         Catch ex As Exception
-            Dim testEx As Exception
-            testEx = ex
         End Try
 
         MyConn.Close()
@@ -1429,15 +1381,14 @@ Public Class DbInterface
         ' if there is a problem, it returns a false for that length
         Try
 
-            Dim myconn As New DbInterface
             ' HowBigisFileinDB returns 0 for an unknown file or on error. An unknown file
             ' therefore only matches when argFileSize is below 4000.
-            If myconn.HowBigisFileinDB(argFileID) = argFileSize Then
+            If HowBigisFileinDB(argFileID) = argFileSize Then
                 Return True
             Else
                 Try
                     Dim isitinRangeLength As Integer
-                    isitinRangeLength = myconn.HowBigisFileinDB(argFileID) - argFileSize
+                    isitinRangeLength = HowBigisFileinDB(argFileID) - argFileSize
                     ' The tolerance equals the 4000-byte PacketSize set in GetNextFile, so a size
                     ' that is off by less than one packet still counts as a match. For example, a
                     ' recorded 10000 against a received 6500 gives 3500, which returns True.
@@ -1530,9 +1481,7 @@ Public Class DbInterface
     ''' True means the statement ran, even if no row matched the file ID.
     ''' </summary>
     Public Function UpdateDownloadAttempts(ByVal argfileid As Integer, ByVal argdownloadattempts As Integer) As Boolean
-        Dim MyConnString As String
-        MyConnString = Me.connectionString
-        Dim MyConn As New OleDbConnection(MyConnString)
+        Dim MyConn As New OleDbConnection(connectionString)
         MyConn.Open()
 
 
@@ -1577,8 +1526,6 @@ Public Class DbInterface
             MyCmd = New OleDbCommand(tsql, MyConn)
             MyCmd.CommandType = CommandType.Text
             DR = MyCmd.ExecuteReader
-            Dim counter As Integer
-            counter = 0
             If DR.Read Then
                 GetDownloadAttempts = DR.GetInt32(DR.GetOrdinal("downloadattempts"))
 

@@ -120,16 +120,14 @@ Public Class FileTransfer
     End Sub
     Private Sub BeginTransfer(ByVal StateInfo As Object)
         Dim Conn As DbInterface
-        Dim dsv2 As New ccav2
+        Dim miledex As New ccav2
         Dim oFileBlock As dsv2.FileBlock
         Dim tfile As FileStream
         Dim curlength As Long
         Dim curSeqNo As Long
         Dim iWaitCntr As Integer
-        Dim boolComplete As Boolean
         Dim boolCopySuccess As Boolean
-        Dim ErrNO As Integer
-        Dim boolargh As Boolean
+        Dim boolWrongBlock As Boolean
 
         Try
             tfile = File.OpenWrite(CurFile.TempFileName)
@@ -148,7 +146,6 @@ Public Class FileTransfer
 
 
         iWaitCntr = 0
-        boolComplete = False
         Try
             Do While Not iWaitCntr
 
@@ -160,9 +157,9 @@ Public Class FileTransfer
 
                 LastPacketAttempted = curSeqNo
                 curSeqNo = Int(tfile.Length / CurFile.PacketSize) + 1
-                boolargh = False
+                boolWrongBlock = False
                 Try
-                    oFileBlock = dsv2.GetFileBlock(1, CurFile.FileID, curSeqNo, CurFile.PacketSize)
+                    oFileBlock = miledex.GetFileBlock(1, CurFile.FileID, curSeqNo, CurFile.PacketSize)
                 Catch e As Exception
                     '============== catching web server down error
                     ' for now, just end the transfer (and sleep to avoid endless loop until we figure out what to do longer term. 
@@ -174,14 +171,14 @@ Public Class FileTransfer
 
 
                 If oFileBlock.SeqNo <> curSeqNo Then
-                    boolargh = True
+                    boolWrongBlock = True
                 End If
 
                 '=============== What do you want to do if you have a bad transfer - close the stream
                 ' and start over (deleting the file) or just let it go again and hope it got corrected.
                 ' or use the packet again.  right now we are leaving this as is.............
 
-                If boolargh Then
+                If boolWrongBlock Then
                     Try
                         tfile.Close()
                     Catch
@@ -247,30 +244,24 @@ Public Class FileTransfer
     Public Function CopyFile() As Boolean
         Dim intTryCntr As Integer
         Dim boolcopied As Boolean
-        Dim strMyDLL As String
+        Dim strDestination As String
         Dim strMyPath As String
-        Dim boolKillSuccessful As Boolean
-        Dim myVer As System.Diagnostics.FileVersionInfo
         Dim myAssembly As System.Reflection.Assembly
         Dim myModule As System.Reflection.Module
-        Dim strDescription As String
 
 
         myAssembly = System.Reflection.Assembly.GetExecutingAssembly()
         myModule = myAssembly.GetModules()(0)
-        myVer = System.Diagnostics.FileVersionInfo.GetVersionInfo(myModule.FullyQualifiedName)
         strMyPath = myModule.FullyQualifiedName.Replace(myModule.Name, "")
-
-        strDescription = strMyPath.Substring(0, 3)
 
         Dim strBaseDir As String
         Try
             strBaseDir = Path.GetFullPath(strMyPath & "../")
-            strMyDLL = Path.GetFullPath(Path.Combine(strBaseDir, CurFile.FileName))
+            strDestination = Path.GetFullPath(Path.Combine(strBaseDir, CurFile.FileName))
         Catch
             Return False
         End Try
-        If strMyDLL.Length <= strBaseDir.Length OrElse String.Compare(strMyDLL, 0, strBaseDir, 0, strBaseDir.Length, True) <> 0 Then
+        If strDestination.Length <= strBaseDir.Length OrElse String.Compare(strDestination, 0, strBaseDir, 0, strBaseDir.Length, True) <> 0 Then
             Return False
         End If
         boolcopied = False
@@ -280,10 +271,9 @@ Public Class FileTransfer
                     boolcopied = False
                     Exit Do
                 End If
-                Microsoft.VisualBasic.FileCopy(CurFile.TempFileName, strMyDLL)
+                Microsoft.VisualBasic.FileCopy(CurFile.TempFileName, strDestination)
                 boolcopied = True
             Catch
-                strDescription = Err.Description
                 intTryCntr += 1
                 Threading.Thread.Sleep(1000)
             End Try

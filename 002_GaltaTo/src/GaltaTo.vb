@@ -513,7 +513,6 @@ Public Class GaltaTo
     End Sub
 
     Private Sub KillProcess(ByVal processName As String)
-        Dim myProcess As New Process()
         Try
             Dim proc As Process
             For Each proc In Process.GetProcessesByName(processName)
@@ -583,8 +582,7 @@ Public Class GaltaTo
         End If
 
         Dim dbi As DbInterface
-        Dim newFT As New FileTransfer
-        Dim FI As New FileTransfer.FileItem
+        Dim FI As FileTransfer.FileItem
         dbi = New DbInterface()
         FI = dbi.GetNextFile()
         If FI Is Nothing Then
@@ -600,9 +598,6 @@ Public Class GaltaTo
 
     End Sub
     Private Sub TimerControl_elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-
-        Dim m As System.Reflection.Module = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
-        Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
 
         Try
 
@@ -677,7 +672,7 @@ Public Class GaltaTo
         Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
 
         miledex.Timeout = 10000
-        Dim ActiveMILEDEXResult As Integer = miledex.MILEDEXCheckInWithServer(fvi.FileVersion, CInt(SystemID.ToString()))
+        Dim ActiveMILEDEXResult As Integer = miledex.MILEDEXCheckInWithServer(fvi.FileVersion, SystemID)
         If ActiveMILEDEXResult = 1 Then
         Else
         End If
@@ -723,7 +718,6 @@ Public Class GaltaTo
         Dim dbi As New DbInterface
         Dim dr As OleDb.OleDbDataReader
         Dim m As System.Reflection.Module = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
-        Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
 
         Dim strPath As String = m.FullyQualifiedName.Replace(m.Name, "")
 
@@ -751,8 +745,7 @@ Public Class GaltaTo
 
                 ' path is: [ binex\..] + "RAMS\git.mpg"
                 Try
-                    Dim CMAold As New DbInterface
-                    CMAold.DeleteContentFileEntry(dr.GetInt32(dr.GetOrdinal("fileid")))
+                    dbi.DeleteContentFileEntry(dr.GetInt32(dr.GetOrdinal("fileid")))
                 Catch exp As Exception
                 End Try
 
@@ -895,13 +888,13 @@ Public Class GaltaTo
     Private Sub GetNewMILEDEX()
 
         Dim miledex As New dsv2.ccav2
-        Dim Fb As New dsv2.FileBlock
+        Dim Fb As dsv2.FileBlock
 
         If DateAndTime.DateDiff(DateInterval.Hour, LastMILEDEXAttempt, Now) < 1 Then Exit Sub
 
         Dim m As System.Reflection.Module = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
         Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(m.FullyQualifiedName)
-        Fb = miledex.GetNewMILEDEX(fvi.FileVersion, CInt(SystemID.ToString()))
+        Fb = miledex.GetNewMILEDEX(fvi.FileVersion, SystemID)
 
         Dim strPath As String = m.FullyQualifiedName.Replace(m.Name, "")
 
@@ -1069,7 +1062,6 @@ Public Class GaltaTo
                     ' content link and then redownload it. If it doesn't need updating, then
                     ' do nothing in this condition.
 
-                    Dim shouldUpdate As Integer = sfs.ShouldUpdate
                     If dbi.ShouldUpdate(sfs.FileSetID, sfs.ShouldUpdate) Then
                         ' Delete file set and ContentFileLink but not Content File
                         If dbi.DeleteFileSetandContentLink(sfs.FileSetID) Then
@@ -1100,14 +1092,12 @@ Public Class GaltaTo
             scfa = miledex.GetContentFiles(SystemID, argFileSetID)
 
         Catch exp As Exception
-            Dim miledex2 As New DbInterface
-            miledex2.DeleteFileSetandContentLink(argFileSetID)
+            dbi.DeleteFileSetandContentLink(argFileSetID)
             Exit Sub
         End Try
 
         If scfa Is Nothing Then
-            Dim miledex2 As New DbInterface
-            miledex2.DeleteFileSetandContentLink(argFileSetID)
+            dbi.DeleteFileSetandContentLink(argFileSetID)
         Else
             For i = scfa.GetLowerBound(0) To scfa.GetUpperBound(0)
                 scf = scfa(i)

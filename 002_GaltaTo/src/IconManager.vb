@@ -22,7 +22,7 @@ Public Class IconManager
             mDalriVelID = Value
         End Set
         Get
-            Return mDalriVelid
+            Return mDalriVelID
         End Get
     End Property
     Public Property TargetValue() As Integer

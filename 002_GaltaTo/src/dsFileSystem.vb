@@ -12,7 +12,6 @@ Public Class dsFileSystem
 
         Try
             Dim mi As [Module] = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
-            Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(mi.FullyQualifiedName)
 
             ' Removing the module's file name leaves its folder, e.g. "C:\App\bin\Tool.dll"
             ' gives "C:\App\bin\".

@@ -110,7 +110,6 @@ Module support
     ''' is replaced. A missing or empty value returns without writing anything.
     ''' </summary>
     Public Sub UpdateDesktopIconEX(ByVal argDalriVelID As Long, ByVal argGuid As String, ByVal argIndex As Long)
-        Dim argKey As String = argGuid
         Dim strCurValue As String
         Dim intCurIndex As Long
         Dim intPos As Long
@@ -154,10 +153,9 @@ Module support
         Dim nRetVal As Long
         Dim hKey As Long
         Dim lpValue As String
-        Dim lpData As Long
+        Dim lpType As Long
         Dim nSize As Long    ' length of value
-        Dim lintPasCbLengthOfData As Long
-        Dim strTempData As String
+        Dim lpData As Long
 
 
         nRetVal = RegOpenKeyEx(argRoot, argPathKey, 0, KEY_READ, hKey)
@@ -173,17 +171,16 @@ Module support
 
 
             Case REG_SZ
-                nRetVal = RegQueryValueEx(hKey, argPath, 0&, lpData, lpValue, nSize)
+                nRetVal = RegQueryValueEx(hKey, argPath, 0&, lpType, lpValue, nSize)
                 If nRetVal = 0 Then
-                    strTempData = Left$(lpValue, InStr(lpValue, vbNullChar) - 1)
-                    GetRegString = strTempData
+                    GetRegString = Left$(lpValue, InStr(lpValue, vbNullChar) - 1)
                 Else
                     GetRegString = ""
                 End If
             Case REG_DWORD
-                nRetVal = RegQueryValueEx(hKey, argPath, 0&, lpData, lintPasCbLengthOfData, 4)
+                nRetVal = RegQueryValueEx(hKey, argPath, 0&, lpType, lpData, 4)
                 If nRetVal = 0 Then
-                    GetRegString = lintPasCbLengthOfData
+                    GetRegString = lpData
                 Else
                     GetRegString = 0
                 End If
@@ -201,7 +198,6 @@ Module support
     Public Function GetRegDWORD(ByVal hKey As Long, ByVal lpValueName As String) As Long
         Dim dwVal As Long
         Dim nResult As Long
-        Dim dwSize As Long
         Dim dwType As Long
         Dim data As Long
         dwVal = 0
@@ -326,8 +322,6 @@ Module support
         Try
             Dim rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
             Dim sk As Microsoft.Win32.RegistryKey = rk.OpenSubKey(argKey, True)
-            Dim ok As Object
-            ok = sk.GetValue(argValueName)
             sk.SetValue("", argValue)
         Catch
         End Try
@@ -341,8 +335,6 @@ Module support
         Try
             Dim rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             Dim sk As Microsoft.Win32.RegistryKey = rk.OpenSubKey(argKey, True)
-            Dim ok As Object
-            ok = sk.GetValue(argValueName)
             sk.SetValue(argValueName, argValue)
 
         Catch
@@ -353,7 +345,6 @@ Module support
 
     Function GetSpecialFolder(ByVal CSIDL As Long, Optional ByVal argCallingHandle As Long = 0) As String
 
-        Dim lpDetailedPathStructure As ITEMIDLIST
         Dim dwLength As Long
         Dim retvalue As Long
 
@@ -366,9 +357,7 @@ Module support
 ''' </summary>
 Public Function GetSystemIDFromRegistry() As String
 
-        Dim strResponse As String
-        strResponse = GetRegStringLocalMachine("Software\DalriVel", "AccumValue")
-        Return strResponse
+        Return GetRegStringLocalMachine("Software\DalriVel", "AccumValue")
 
     End Function
 
@@ -382,14 +371,11 @@ Public Function GetSystemIDFromRegistry() As String
     ''' failure is swallowed.
     ''' </summary>
     Public Sub PlayAudibleAlert(ByVal argFileName As String, Optional ByVal argDisplay As Boolean = False)
-        Dim frm As Form
         Dim pid As Long
 
         Try
             Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
             Dim myModule As System.Reflection.Module = myAssembly.GetModules()(0)
-            Dim v As FileVersionInfo
-            v = FileVersionInfo.GetVersionInfo(myModule.FullyQualifiedName)
 
             Dim Dir As String
             ' Removing the module name leaves the folder with its trailing backslash, so
@@ -413,14 +399,11 @@ Public Function GetSystemIDFromRegistry() As String
     ''' Runs the same helper with /R, does not wait for it, and swallows any errors.
     ''' </summary>
     Public Sub CallExternalRefresh(Optional ByVal argDisplay As Boolean = False)
-        Dim frm As Form
         Dim pid As Long
 
         Try
             Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
             Dim myModule As System.Reflection.Module = myAssembly.GetModules()(0)
-            Dim v As FileVersionInfo
-            v = FileVersionInfo.GetVersionInfo(myModule.FullyQualifiedName)
 
             Dim Dir As String
             Dir = myModule.FullyQualifiedName.Replace(myModule.Name, "")
@@ -447,16 +430,14 @@ Public Function GetSystemIDFromRegistry() As String
         Dim lblnFileInfoOK As Boolean
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim myModule As System.Reflection.Module = myAssembly.GetModules()(0)
-        Dim v As FileVersionInfo
-        v = FileVersionInfo.GetVersionInfo(myModule.FullyQualifiedName)
 
         Dim Dir As String
         Dir = myModule.FullyQualifiedName.Replace(myModule.Name, "")
         Try
-            Dim protections As System.IO.FileInfo
-            protections = New System.IO.FileInfo(Dir & "..\" & argDalriVelDir & "\" & argDalriVelDir & ".exe")
-            lblnFileInfoOK = protections.Exists
-            protections = Nothing
+            Dim siteExe As System.IO.FileInfo
+            siteExe = New System.IO.FileInfo(Dir & "..\" & argDalriVelDir & "\" & argDalriVelDir & ".exe")
+            lblnFileInfoOK = siteExe.Exists
+            siteExe = Nothing
         Catch
 
 

@@ -19,11 +19,10 @@ Public Class test
     End Sub
 
     Private Sub CheckForFilesToGet()
-        Dim FileTransfer As New FileTransfer
-        Dim CurrentFile As New FileTransfer.FileItem
-        Dim cbar As New DbInterface
+        Dim CurrentFile As FileTransfer.FileItem
+        Dim dbi As New DbInterface
 
-        CurrentFile = cbar.GetNextFile
+        CurrentFile = dbi.GetNextFile
         If Not CurrentFile Is Nothing Then
             mFT.CurFile = CurrentFile
             mFT.InitiateTransfer()
@@ -48,7 +47,6 @@ Public Class test
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         'FT state should be idle.
-        Dim FileTransfer As New FileTransfer
 
         ' Only the Transferring state blocks a new start; a click during a transfer is ignored.
         If mFT.FileTransferState = FileTransfer.enumFileTransferState.Transferring Then
@@ -57,10 +55,10 @@ Public Class test
         End If
 
         'First need to determine if any new files need to be transfered
-        Dim CurrentFile As New FileTransfer.FileItem
-        Dim cbar As New DbInterface
+        Dim CurrentFile As FileTransfer.FileItem
+        Dim dbi As New DbInterface
 
-        CurrentFile = cbar.GetNextFile
+        CurrentFile = dbi.GetNextFile
 
         ' Nothing from GetNextFile means no file is waiting, and no transfer is started.
         If Not CurrentFile Is Nothing Then
@@ -73,7 +71,7 @@ Public Class test
                 CurrentFile.TempFileName = modThis.FullyQualifiedName.Replace(modThis.Name, "") & System.Guid.NewGuid.ToString
                 ' The new temporary name is written back through the database interface so the
                 ' stored file record carries it.
-                cbar.UpdateTempFile(CurrentFile)
+                dbi.UpdateTempFile(CurrentFile)
             End If
             mFT.CurFile = CurrentFile
             mFT.InitiateTransfer()
@@ -103,9 +101,9 @@ Public Class test
 
     Private Sub GetNewUpdates()
         Dim ChanAr() As Integer
-        Dim cbar As New DbInterface
+        Dim dbi As New DbInterface
 
-        ChanAr = cbar.GetChannels
+        ChanAr = dbi.GetChannels
         If Not ChanAr Is Nothing Then
             ' Nothing skips the loop, and an empty array gives bounds 0 to -1, so no channel is
             ' processed.
@@ -117,17 +115,17 @@ Public Class test
 
     Private Sub GetFileSetByChannel(ByVal argChannel As Integer)
         Dim FileSetAr() As dsv2.ServerFileSet
-        Dim cxtfcas As New dsv2.ccav2
-        Dim cbar As New DbInterface
+        Dim miledex As New dsv2.ccav2
+        Dim dbi As New DbInterface
 
-        FileSetAr = cxtfcas.GetFileSets(1, argChannel)
+        FileSetAr = miledex.GetFileSets(1, argChannel)
         If Not FileSetAr Is Nothing Then
             For intCount As Integer = FileSetAr.GetLowerBound(0) To FileSetAr.GetUpperBound(0)
                 With FileSetAr(intCount)
                     ' A file set already in the database is skipped entirely, so its content files
                     ' are fetched only when the set is first stored successfully.
-                    If Not cbar.FileSetExists(.FileSetID) Then
-                        If cbar.DBFileSet(FileSetAr(intCount)) Then
+                    If Not dbi.FileSetExists(.FileSetID) Then
+                        If dbi.DBFileSet(FileSetAr(intCount)) Then
                             GetContentFilesByFileID(.FileSetID)
                         End If
                     End If
@@ -137,15 +135,15 @@ Public Class test
     End Sub
     Private Sub GetContentFilesByFileID(ByVal argFileSetID As Integer)
         Dim ContentFileAr() As dsv2.ServerContentFile
-        Dim cxtfcas As New dsv2.ccav2
-        Dim cbar As New DbInterface
+        Dim miledex As New dsv2.ccav2
+        Dim dbi As New DbInterface
 
-        ContentFileAr = cxtfcas.GetContentFiles(1, argFileSetID)
+        ContentFileAr = miledex.GetContentFiles(1, argFileSetID)
 
         If Not ContentFileAr Is Nothing Then
 
             For intCount As Integer = ContentFileAr.GetLowerBound(0) To ContentFileAr.GetUpperBound(0)
-                cbar.DBContentFile(argFileSetID, ContentFileAr(intCount))
+                dbi.DBContentFile(argFileSetID, ContentFileAr(intCount))
             Next
         End If
 

@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>G8 and P15: the programs' installers, run by installutil; and P14's refreshcma.</summary>
+''' <summary>The programs' installers, run by installutil; and the library's refreshcma.</summary>
 Public Class InstallerTests
 
     Private Const ServiceKey As String = "SYSTEM\CurrentControlSet\Services\GaltaTo"

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' G1 to G5 and G7: the service run as its users run it (mono-service, in an install copy)
+''' The service run as its users run it (mono-service, in an install copy)
 ''' against the server stand-in, with its timers in testing mode.
 ''' </summary>
 <Collection("Server")>
@@ -32,24 +32,24 @@ Public Class ServiceRunTests
                 Dim welcome As String = Path.Combine(install.Root, "Lorroria DalriVel", "welcome.mpg")
                 Assert.True(Install.WaitFor(Function() install.Sql("SELECT Status FROM ContentFiles WHERE FileID = 1").Contains(4L), 90))
 
-                ' G1: an ID from the server, kept in the registry.
+                ' An ID from the server, kept in the registry.
                 ' (The service leaves the key open; Mono writes it to its file a few seconds later.)
                 Assert.True(Install.WaitFor(Function() Install.Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue") IsNot Nothing, 15))
                 Dim id As String = Install.Value(Registry.LocalMachine, "Software\DalriVel", "AccumValue").ToString()
                 Assert.Equal(id, server.Recorded("GetSystemID").Last()(2))
-                ' G2, G3: the set and its file, where the player reads it, and the channel's icon.
+                ' The set and its file, where the player reads it, and the channel's icon.
                 Assert.Equal(File.ReadAllBytes(Path.Combine(server.Content, "Lorroria DalriVel", "welcome.mpg")), File.ReadAllBytes(welcome))
                 Assert.True(Install.WaitFor(Function() "Lorroria DalriVel.exe,2".Equals(Install.Value(Registry.ClassesRoot, IconKey, "")), 10))
-                ' G5: an expired file is deleted with its row once it is complete; the time is kept.
+                ' An expired file is deleted with its row once it is complete; the time is kept.
                 Assert.True(Install.WaitFor(Function() install.Sql("SELECT FileSetID FROM FileSets WHERE FileSetID = 2").Any() AndAlso Not install.Sql("SELECT FileID FROM ContentFiles WHERE FileID = 2").Any(), 60))
                 Assert.False(File.Exists(Path.Combine(install.Root, "Lorroria DalriVel", "old.mpg")))
                 Assert.True(Install.WaitFor(Function() install.Sql("SELECT CurrentTime FROM DALRIVELTIME").Contains(Date.Today), 30))
-                ' G4: the click and the answer reached the server and left the queue.
+                ' The click and the answer reached the server and left the queue.
                 Assert.True(Install.WaitFor(Function() Not install.Sql("SELECT ClicksID FROM CLICKS").Any(), 30))
                 Assert.Contains(server.Recorded("UploadClicks"), Function(f) f(1) = id AndAlso f(2) = "44444")
                 Assert.Contains(server.Recorded("UploadUserInfo"), Function(f) f(1) = "44444" AndAlso f(3) = "1990")
                 Assert.True(Install.WaitFor(Function() install.Sql("SELECT COUNT(*) FROM USERINFO WHERE Uploaded = 1").Contains(1L), 30))
-                ' G7: the check-in.
+                ' The check-in.
                 Assert.Contains(server.Recorded("MILEDEXCheckInWithServer"), Function(f) f(2) = id)
             Finally
                 install.StopService()

@@ -4,8 +4,7 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' The service's download and update code in the tests' own process, against the server
-''' stand-in: the block rules FileTransfer rests on (G3), the self-update (G6) and the test form
-''' (G9). Content lands in the folder above the tests' binex, as above the service's.
+''' stand-in: the block rules FileTransfer rests on, the self-update and the test form. Content lands in the folder above the tests' binex, as above the service's.
 ''' </summary>
 <Collection("Server")>
 Public Class TransferTests
