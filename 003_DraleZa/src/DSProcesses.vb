@@ -4,7 +4,6 @@ Public Class DSProcesses
     ''' extension.
     ''' </summary>
     Public Function IsProcessRunning(ByVal processname As String) As Integer
-        Dim pp As New Process()
         Dim i As Integer = 0
         For Each proc As Process In Process.GetProcessesByName(processname)
             i = i + 1

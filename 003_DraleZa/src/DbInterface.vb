@@ -25,7 +25,6 @@ Public Class DbInterface
         Dim mycmd, updatefslinksCmd As OleDbCommand
         Dim myconn As OleDbConnection
         Dim connstr, fslinkstr, cmdtxt As String
-        Dim rowsaffected As Integer
 
         ' This sub adds clicks for each video in a filest
         connstr = ConnectionString
@@ -72,7 +71,7 @@ Public Class DbInterface
             fslinkstr = "UPDATE FILESETS SET NUMBEROFPLAYS = 1 WHERE FILESETID = " & argFileSetID.ToString
             updatefslinksCmd = New OleDbCommand(fslinkstr, myconn)
             updatefslinksCmd.CommandType = CommandType.Text
-            rowsaffected = updatefslinksCmd.ExecuteNonQuery
+            updatefslinksCmd.ExecuteNonQuery()
             myconn.Close()
 
         Catch ex As Exception
@@ -120,15 +119,7 @@ Public Class DbInterface
         Dim mycmd, updatecontentfiles As OleDbCommand
         Dim myconn, myupdateconn As OleDbConnection
         Dim cmdstring, filestatusstr, FileName, updatestr As String
-        Dim myvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-        Dim curdir, cmd_line As String
         Dim isthisthedselite, Missingfiles As Boolean
-        Dim objmodule As System.Reflection.Module = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
-        curdir = objmodule.FullyQualifiedName
-        ' Removing the module file name leaves its folder with a trailing backslash. Its first
-        ' three characters are then the drive root, such as "C:\".
-        curdir = curdir.Replace(objmodule.Name, "")
-        cmd_line = curdir.Substring(0, 3)
 
         ' This Sub returns true if content file is missing. In that case download the file 
         ' For a client to download a file 
@@ -228,13 +219,11 @@ Public Class DbInterface
         Dim mycmd, updatecontentfiles As OleDbCommand
         Dim myconn, myupdateconn As OleDbConnection
         Dim cmdstring, filestatusstr, FileName, updatestr As String
-        Dim myvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-        Dim curdir, cmd_line As String
+        Dim curdir As String
         Dim Missingfiles As Boolean
         Dim objmodule As System.Reflection.Module = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
         curdir = objmodule.FullyQualifiedName
         curdir = curdir.Replace(objmodule.Name, "")
-        cmd_line = curdir.Substring(0, 3)
 
         ' This Sub returns true if content file is missing. Every video content file should be present.
 
@@ -410,7 +399,6 @@ Public Class DbInterface
     End Function
     Public Sub AddTable()
 
-        Dim cur_title As String
         Dim cmd As OleDbCommand
         Dim connstr As String
         connstr = ConnectionString
@@ -419,8 +407,6 @@ Public Class DbInterface
         myconn = New OleDbConnection(connstr)
 
         Dim mystr As String
-
-        cur_title = "select TABLE_NAME from user_tables"
 
         mystr = "CREATE TABLE CRM ([Id] COUNTER, [URL] TEXT(10), [DalriVelID] NUMBER(3))"
 
@@ -512,15 +498,12 @@ Public Class DbInterface
 
                     Dim dr2 As OleDb.OleDbDataReader
                     Dim cmd2 As Object
-                    Dim connstr2 As String
                     Dim cmdstring2 As String
-
-                    connstr2 = connstr
 
                     Dim myconn2 As OleDbConnection
                     ' A new connection is opened for each row because dr keeps myconn busy for the
                     ' whole loop.
-                    myconn2 = New OleDbConnection(connstr2)
+                    myconn2 = New OleDbConnection(connstr)
 
                     myconn2.Open()
 
@@ -716,9 +699,7 @@ Public Class DbInterface
 
     Public Function GetFileSetInfoDR(ByVal argconn As OleDbConnection, ByVal argFileSetID As Integer, ByVal argIsContentLink As Boolean) As OleDbDataReader
 
-        Dim mystr, connectionstr As String
-
-        connectionstr = ConnectionString
+        Dim mystr As String
 
         ' When argIsContentLink is True, this selects the FileSets row. When it is False, it
         ' selects the content links joined to their files in PlayOrder. On an exception the
@@ -731,11 +712,9 @@ Public Class DbInterface
 
 
         Try
-            Dim count As Integer
             Dim cmd As OleDbCommand
             Dim dr As OleDbDataReader
 
-            count = 0
             cmd = New OleDbCommand(mystr, argconn)
             dr = cmd.ExecuteReader()
             GetFileSetInfoDR = dr
@@ -989,7 +968,7 @@ Public Class DbInterface
        
         Dim mycmd As OleDbCommand
         Dim myconn As OleDbConnection
-        Dim cmdstring, ID As String
+        Dim cmdstring, filepath As String
         Dim connectionstr As String
         connectionstr = ConnectionString
 
@@ -1005,17 +984,17 @@ Public Class DbInterface
         While mydr.Read
 
 
-            ID = mydr.GetString(mydr.GetOrdinal("filename"))
+            filepath = mydr.GetString(mydr.GetOrdinal("filename"))
             ' The file name is resolved against the parent of the startup path. For example,
             ' "C:\App\bin" & "\..\" & "video\a.wmv" gives "C:\App\bin\..\video\a.wmv", which
             ' resolves to "C:\App\video\a.wmv".
-            ID = argApplicationStartupPath & "\..\" & ID
+            filepath = argApplicationStartupPath & "\..\" & filepath
             ' We have the contentlinkid now we need to remove the actual file from disk
             ' First get the file name
             'Test for existance before deletion
 
 
-            Dim fileinf As New FileInfo(ID)
+            Dim fileinf As New FileInfo(filepath)
 
             If fileinf.Exists Then
                 Try
@@ -1025,7 +1004,7 @@ Public Class DbInterface
                     ' link of the file set being cleaned up; if DeleteContentLink runs first, the
                     ' count drops to 0 and nothing is deleted.
                     If HowManyFileSetsDoesThisContentIdBelongTo(argcontentid) = 1 Then
-                        Kill(ID)
+                        Kill(filepath)
                     End If
                 Catch ex As Exception
 
@@ -1079,7 +1058,7 @@ Public Class DbInterface
         Dim mycmd As OleDbCommand
         Dim myconn As OleDbConnection
         Dim dr As OleDbDataReader
-        Dim PlayFileSetCount As Integer
+        Dim FileSetCount As Integer
 
         connectionstr = ConnectionString
         myconn = New OleDbConnection(connectionstr)
@@ -1092,13 +1071,13 @@ Public Class DbInterface
         dr = mycmd.ExecuteReader
         While dr.Read()
 
-            PlayFileSetCount = dr.GetInt32(dr.GetOrdinal("CountOfFilesetIDs"))
+            FileSetCount = dr.GetInt32(dr.GetOrdinal("CountOfFilesetIDs"))
 
         End While
 
         myconn.Close()
 
-        HowManyVideosInGroup = PlayFileSetCount
+        HowManyVideosInGroup = FileSetCount
     End Function
     Public Function getstreamURL(ByVal argFileSetID As Integer) As String
         Dim connectionstr, cmdstr As String

@@ -100,16 +100,13 @@ Public Class FileGroup
     ''' </summary>
     Public Sub LoadFileGroup(ByVal argGroupID As Integer, ByVal argFileSetIndexStart As Integer, ByVal argFileSetIndexEnd As Integer, ByVal argApplicationPath As String)
         Dim il As Integer
-        Dim ConString As Object
         Dim strConnectionString As String
         Dim db As DbInterface
         Dim MyCon As OleDbConnection
         il = 0
         Try
-            ConString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & argApplicationPath & "\..\binex\" & "dalrivelEX.dsd" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+            strConnectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=" & argApplicationPath & "\..\binex\" & "dalrivelEX.dsd" & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
 
-
-            strConnectionString = ConString
 
             MyCon = New OleDbConnection(strConnectionString)
             MyCon.Open()
@@ -119,7 +116,7 @@ Public Class FileGroup
             LastErrorDesc = ""
 
             il = 1
-            db = New DbInterface(ConString)
+            db = New DbInterface(strConnectionString)
 
             il = 2
             il = 3
@@ -138,10 +135,6 @@ Public Class FileGroup
             il = 5
             Dim filesetndx As Integer
             filesetndx = 0
-            Dim argstart As Integer
-            Dim argend As Integer
-            argstart = argFileSetIndexStart
-            argend = argFileSetIndexEnd
             il = 6
             dr = db.GetFileGroupDr(MyCon, argGroupID, argFileSetIndexStart, argFileSetIndexEnd, False)
 
@@ -150,7 +143,7 @@ Public Class FileGroup
                 il = 8
 
 
-                Dim fileid As Integer
+                Dim filesetid As Integer
                 ' Grows by one slot per row. With no rows, FileSets is left as it was.
                 ReDim Preserve Me.FileSets(filesetndx)
 
@@ -160,11 +153,11 @@ Public Class FileGroup
                 il = 10
 
                 il = 11
-                fileid = dr.GetInt32(dr.GetOrdinal("FileSetID"))
+                filesetid = dr.GetInt32(dr.GetOrdinal("FileSetID"))
 
 
                 il = 12
-                FileSets(filesetndx).LoadFileSet(fileid, argApplicationPath)
+                FileSets(filesetndx).LoadFileSet(filesetid, argApplicationPath)
                 ' These are overwritten for each file set, so after the loop they reflect only the
                 ' last file set loaded.
                 Me.LastErrorDesc = FileSets(filesetndx).LastErrorDesc

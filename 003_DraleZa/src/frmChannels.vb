@@ -11,7 +11,7 @@ Public Class frmChannels
     Private mvarmingroupid As Integer
     Private mvarMPBackColor As System.Drawing.Color
     Private mvarTextColor As System.Drawing.Color
-    Private mvarTargetMediaMenu As ucMediaPlayer
+    Private mvarTargetMediaPlayer As ucMediaPlayer
     Private FileGroups() As FileGroup
     Private mvarConnectionString As String
 
@@ -46,12 +46,12 @@ Public Class frmChannels
     Public Property TargetMediaPlayer() As ucMediaPlayer
         Get
 
-            Return mvarTargetMediaMenu
+            Return mvarTargetMediaPlayer
 
         End Get
         Set(ByVal Val As ucMediaPlayer)
 
-            mvarTargetMediaMenu = Val
+            mvarTargetMediaPlayer = Val
 
         End Set
     End Property
@@ -130,11 +130,8 @@ Public Class frmChannels
     End Property
 
     Private Sub cmdSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSet.Click
-        Dim allhaveselections As Boolean
-        Dim anyhaveselections As Boolean
 
         Dim selectedchannelcount As Integer
-        Dim remainingchannelcount As Integer
         Dim notselectedchannelnames As String
         Dim pendingfiles As Integer
         Dim grp As System.Windows.Forms.CheckBox
@@ -150,7 +147,6 @@ Public Class frmChannels
                 pendingfiles = CheckForPendingDownloads(grp.Tag)
                 If pendingfiles > 0 Then
                     remainingchannels = remainingchannels + 1
-                    anyhaveselections = True
                     notselectedchannelnames = notselectedchannelnames & "Channel: " & grp.Text & " has " & pendingfiles.ToString & " Files Pending" & vbCrLf
                 End If
 
@@ -216,8 +212,6 @@ Public Class frmChannels
         fGroupsSQL = fGroupsSQL & " HAVING(((Filesets.GroupID) = " & argChannel.ToString & "))"
         sqlGroups = New OleDbCommand(fGroupsSQL, fGroupCon)
         drGroups = sqlGroups.ExecuteReader
-        Dim i As Integer
-        i = 0
         ' No row from the reader is the zero case, not an error.
         If drGroups.Read() = True Then
 
@@ -248,8 +242,6 @@ Public Class frmChannels
             fGroupsSQL = "SELECT enabled from FileGroups where GroupID = " & argGroup.ToString
             sqlGroups = New OleDbCommand(fGroupsSQL, fGroupCon)
             drGroups = sqlGroups.ExecuteReader
-            Dim i As Integer
-            i = 0
             If drGroups.Read() = True Then
 
                 If drGroups.GetInt32(drGroups.GetOrdinal("Enabled")) <> 0 Then
@@ -290,14 +282,11 @@ Public Class frmChannels
         Dim i As Integer
         Dim twobeginpoint As Integer
         Dim twobeginpoint2 As Integer
-        Dim cpoint As Integer
         Dim SQL As String
-        Dim CurrentX As Integer
         Dim strConnectionString As String
         Dim MyCon As OleDbConnection
         twobeginpoint = 0
         twobeginpoint2 = 0
-        cpoint = 0
         i = 0
         strConnectionString = mvarConnectionString
         Try
@@ -314,7 +303,6 @@ Public Class frmChannels
             dr = Cmd.ExecuteReader()
             twobeginpoint = Me.picSelectChannels.Height + 20
             twobeginpoint2 = Me.picSelectChannels.Height + 20
-            cpoint = 10
             Dim cb As System.Windows.Forms.CheckBox
             While dr.Read()
                 cb = New System.Windows.Forms.CheckBox

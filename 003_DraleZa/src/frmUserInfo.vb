@@ -144,7 +144,6 @@ Public Class frmUserInfo
             MsgBox("Please select a month.", MsgBoxStyle.OKOnly, "Select Month")
             Exit Sub
         End If
-        Dim ud As net.dalrivel.reporter.JaldeLia.JaldeLia
         Try
         Catch ex As Exception
             MsgBox("Error submitting: " & Err.Description)
@@ -162,7 +161,6 @@ Public Class frmUserInfo
         End Try
 
         If RadioMale.Checked = True Or RadioFemale.Checked = True Then
-            ud = New net.dalrivel.reporter.JaldeLia.JaldeLia
             ' CallingControl must be set by the caller before Activate is clicked.
             dbInt = New DbInterface(CallingControl.ConnectionString)
             Try

@@ -108,9 +108,6 @@ Module support
     ''' argCallingHAndle are not used.
     ''' </summary>
     Public Sub UpdateDesktopIconEX(ByVal argDalriVelID As Long, ByVal argGuid As String, ByVal argIndex As Long, Optional ByVal argCallingHAndle As Long = 0)
-        Dim tmpKey As String
-        tmpKey = argGuid
-
         Dim iconstr As String
         Dim ci As Long
         Dim index As Long
@@ -145,7 +142,7 @@ Module support
         Dim retVal As Long
         Dim hKey As Long
         Dim dwType As Long
-        Dim lpValueName As Long
+        Dim lpcbData As Long
         Dim rtnValue As String
         Dim result As Long
         Dim rtnLongValue As Long
@@ -156,16 +153,15 @@ Module support
         If retVal = 0 Then  'OK
 
             result = 0
-            ' The receive buffer is 255 null characters. lpValueName holds its size, not a
-            ' name.
+            ' The receive buffer is 255 null characters, and lpcbData holds its size.
             rtnValue = New String(Chr(0), 255)
-            lpValueName = Len(rtnValue)
+            lpcbData = Len(rtnValue)
 
             Select Case ExpectedType
                 Case REG_SZ
                     ' Both branches exit, so the loop body runs once.
                     Do
-                        retVal = RegQueryValueEx(hKey, argPath, 0, dwType, rtnValue, lpValueName)
+                        retVal = RegQueryValueEx(hKey, argPath, 0, dwType, rtnValue, lpcbData)
                         If retVal = 0 Then
                             ' The buffer starts as all nulls, so the text ends at the first
                             ' Chr(0).
@@ -206,7 +202,6 @@ Module support
         Dim lpReserved As Long          'Must be 0
         Dim lpType As Long              'Variable to receive type of value
         Dim lpData As Long              'Variabel to receive string value
-        Dim lpcbData As Long            'Will receive actual size of value string / this will be 4 on return
 
         retVal = RegQueryValueEx(hKey, lpValueName, lpReserved, lpType, lpData, 4)
 
@@ -226,8 +221,6 @@ Module support
 
         Dim Result As Long
         Dim hKey As Long
-        Dim dwType As Long
-        Dim sNewValue As String
 
         Result = RegOpenKeyEx(argRoot, argPathKey, 0, KEY_WRITE, hKey)
 
@@ -252,8 +245,6 @@ Module support
 
         Dim Result As Long
         Dim hKey As Long
-        Dim dwType As Long
-        Dim sNewValue As String
 
         Result = RegOpenKeyEx(argRoot, argPathKey, 0, KEY_WRITE, hKey)
 
@@ -276,8 +267,6 @@ Module support
 
         Dim Result As Long
         Dim hKey As Long
-        Dim dwType As Long
-        Dim sNewValue As String
 
         Result = RegOpenKeyEx(argRoot, argPathKey, 0, KEY_WRITE, hKey)
 
@@ -367,16 +356,14 @@ Module support
     End Function
 
     ''' <summary>
-    ''' Always writes the key's default value. argValueName is only read, and that read result
-    ''' is unused. UpdateDesktopIconEX depends on this, because it reads with an empty name. Any
-    ''' failure, including a missing key or denied write access, is swallowed.
+    ''' Always writes the key's default value; argValueName is not used. UpdateDesktopIconEX
+    ''' depends on this, because it reads with an empty name. Any failure, including a missing key
+    ''' or denied write access, is swallowed.
     ''' </summary>
     Public Sub SetRegStringExDotNet(ByVal argKey As String, ByVal argValueName As String, ByVal argValue As String)
         Try
             Dim key1 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
             Dim key2 As Microsoft.Win32.RegistryKey = key1.OpenSubKey(argKey, True)
-            Dim o As Object
-            o = key2.GetValue(argValueName)
             key2.SetValue("", argValue)
         Catch
         End Try
@@ -391,8 +378,6 @@ Module support
         Try
             Dim key1 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             Dim key2 As Microsoft.Win32.RegistryKey = key1.OpenSubKey(argKey, True)
-            Dim o As Object
-            o = key2.GetValue(argValueName)
             key2.SetValue(argValueName, argValue)
         Catch
         End Try
@@ -404,24 +389,14 @@ Module support
         Try
             Dim key1 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
             Dim key2 As Microsoft.Win32.RegistryKey = key1.OpenSubKey(argKey, True)
-            Dim o As Object
-            o = key2.GetValue(argValueName)
             key2.SetValue(argValueName, argValue)
         Catch
         End Try
     End Sub
     Public Function GetSpecialFolder(ByVal CSIDL As Long, Optional ByVal argCallingHandle As Long = 0) As String
 
-        Dim sAns As String
-        Dim sPath As String
-        Dim pIDL As Long
-        Dim WindowsFolder As String
-        Dim SpecialPath As String
-        Dim n As Integer
-        Dim m As Integer
 
         Dim lngItemID As Long
-        Dim sBuffer As String
         Dim lResult As Long
 
         lResult = SHGetSpecialFolderLocation(argCallingHandle, CSIDL_DESKTOPDIRECTORY, lngItemID)

@@ -29,7 +29,7 @@ Public Class ucExternalBrowserToolbar
         ReDim Preserve TB.ToolBarItems(2)
         Dim X As Object
         Dim str As String
-        Dim Width As Integer
+        Dim ItemWidth As Integer
         Dim iTBItem As Integer
 
         ' This starting left is only provisional; ResizeMe at the end of Load re-centres from
@@ -44,15 +44,15 @@ Public Class ucExternalBrowserToolbar
             Select Case iCounter
                 Case 0
                     str = "Back"
-                    Width = 90
+                    ItemWidth = 90
                     TB.ToolBarItems(iCounter).ButtonAction = ToolbarItem.ToolbarButtonActionEnum.BrowserBack
                 Case 2
                     str = "Forward"
-                    Width = 90
+                    ItemWidth = 90
                     TB.ToolBarItems(iCounter).ButtonAction = ToolbarItem.ToolbarButtonActionEnum.BrowserForward
                 Case 1
                     str = "Refresh"
-                    Width = 90
+                    ItemWidth = 90
                     TB.ToolBarItems(iCounter).ButtonAction = ToolbarItem.ToolbarButtonActionEnum.BrowserRefresh
             End Select
 
@@ -63,7 +63,7 @@ Public Class ucExternalBrowserToolbar
             TB.ToolBarItems(iCounter).MouseOverBitmap = New Bitmap(Application.StartupPath & "/images/browser_" & str & "_ov.png")
             TB.ToolBarItems(iCounter).Top = 0
             TB.ToolBarItems(iCounter).Left = X
-            TB.ToolBarItems(iCounter).Width = Width
+            TB.ToolBarItems(iCounter).Width = ItemWidth
             TB.ToolBarItems(iCounter).Height = 81
             ' Each button starts where the previous one ends, so there is no gap between them.
             X = X + TB.ToolBarItems(iCounter).Width

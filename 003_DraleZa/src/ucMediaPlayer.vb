@@ -249,12 +249,12 @@ Public Class ucMediaPlayer
         ' Read first: the restart check below skips its periodic launch when testing.
         Testing = IsTesting()
         CheckMILEDEXStatusandRestart()
-        Dim x As dsRegistry
+        Dim dsreg As dsRegistry
         Dim registered As Long
-        x = New dsRegistry
+        dsreg = New dsRegistry
         ' A value that converts to 0 shows the user info dialog modally before anything else in
         ' Load.
-        registered = CType(x.GetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "Registered"), Long)
+        registered = CType(dsreg.GetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "Registered"), Long)
         If registered = 0 Then
             Dim frmui As New frmUserInfo(DalriVelID)
             frmui.CallingControl = Me
@@ -267,13 +267,13 @@ Public Class ucMediaPlayer
         If ageverified = 0 Then
             ' MA is written as 0 before the check, so a failed or thrown check leaves 0 stored and
             ' the check runs again on the next load.
-            x.SetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "MA", 0)
+            dsreg.SetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "MA", 0)
             Dim a As New JaldeLia
             Try
                 ' The stored result is what LoadMediaPlayers compares with 18 to choose the stream
                 ' variant.
                 ageverified = a.VerifyAge(DalriVelID, CInt(GetSystemIDFromRegistry))
-                x.SetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "MA", ageverified)
+                dsreg.SetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "MA", ageverified)
             Catch ex As Exception
                 ageverified = 0
             End Try
@@ -281,10 +281,10 @@ Public Class ucMediaPlayer
 
 
         LeaveBehindID = 0
-        Dim zz As New DbInterface(ConnectionString)
+        Dim myDBInterface As New DbInterface(ConnectionString)
         ' True selects the content error image. The folder passed is the parent of StartupPath,
         ' the same folder LoadMediaPlayers uses for local files.
-        If zz.CheckforFilesandReRequest(dsafilename, mingroupid, maxgroupid, StartupPath + "\..\") = True Then
+        If myDBInterface.CheckforFilesandReRequest(dsafilename, mingroupid, maxgroupid, StartupPath + "\..\") = True Then
             ShowFileMissingImage = True
         Else
             ShowFileMissingImage = False
@@ -299,7 +299,7 @@ Public Class ucMediaPlayer
             Else
                 ' With 0, 1 or 2 plays recorded the instructions image is shown. From 3 plays on,
                 ' the MediaCenter image is shown.
-                If zz.HowManyVideosPlayedForThisDalriVel(mingroupid, maxgroupid) > 2 Then
+                If myDBInterface.HowManyVideosPlayedForThisDalriVel(mingroupid, maxgroupid) > 2 Then
 
                     Me.picStartup.Image = New Bitmap(Me.StartupPath + "/images/MediaCenter.jpg")
                 Else
@@ -327,10 +327,9 @@ Public Class ucMediaPlayer
             Dim errdb As DbInterface
             errdb.AddError(CInt(GetSystemIDFromRegistry()), Me.DalriVelID, Err.Description)
         End Try
-        Dim f As New System.EventArgs
         ' Lays out the frame, the menu and any players at the current size. This also shows the
         ' full screen button again.
-        ucMediaPlayer_Resize(Me, f)
+        ucMediaPlayer_Resize(Me, New System.EventArgs)
     End Sub
     Private Sub CheckMILEDEXStatusandRestart()
 
@@ -470,7 +469,6 @@ skipwaiting:
             If argFS.ContentFiles(i).PlayOrder <> 0 Then
                 If argFS.ContentFiles(i).PlayOrder = 66 Then
                     Try
-                        Dim h As New DbInterface(ConnectionString)
                         Dim myASX As String
                         StreamFlag = True
                         Dim rAge As Integer = GetAgeFromRegistry()
@@ -540,13 +538,11 @@ skipwaiting:
     ''' Returns MA as stored. The value is 0 while the age is unverified.
     ''' </summary>
     Public Function GetAgeFromRegistry() As Integer
-        Dim intReturn As Integer
-        Dim x As dsRegistry
-        Dim registered As Integer
-        x = New dsRegistry
-        registered = CType(x.GetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "MA"), Integer)
-        intReturn = registered
-        Return intReturn
+        Dim dsreg As dsRegistry
+        Dim ageverified As Integer
+        dsreg = New dsRegistry
+        ageverified = CType(dsreg.GetRegistryValue(dsRegistry.Hive.HKEY_CURRENT_USER, "Software\DalriVel\" + DalriVelID.ToString, "MA"), Integer)
+        Return ageverified
     End Function
     Public Sub OldLoadMediaPlayers(ByVal argFS As FileSet)
 
@@ -604,8 +600,6 @@ skipwaiting:
             mediap(i) = thisPlayer
         Next
 
-        Dim counter As Integer
-        counter = 0
         ' add a custom playlist
         Dim ThisDir As New System.IO.DirectoryInfo(Me.StartupPath)
         Dim ParentDir As System.IO.DirectoryInfo = ThisDir.Parent
@@ -962,13 +956,13 @@ skipwaiting:
         ' And binds tighter than Or, so Stopped (1) always triggers this block, while MediaEnded
         ' (8) triggers it only when the current item's URL equals the last playlist item's URL.
         ' Stopping from the skin therefore also shows the leave-behind image.
-        If e.newState = 1 Or e.newState = 8 And mediap(0).currentMedia.sourceURL = mediap(0).currentPlaylist.Item(mediap(0).currentPlaylist.count - 1).sourceURL Then
+        If e.newState = WMPLib.WMPPlayState.wmppsStopped Or e.newState = WMPLib.WMPPlayState.wmppsMediaEnded And mediap(0).currentMedia.sourceURL = mediap(0).currentPlaylist.Item(mediap(0).currentPlaylist.count - 1).sourceURL Then
             Try
-                Dim o As New DbInterface(Me.ConnectionString)
+                Dim myDBInterface As New DbInterface(Me.ConnectionString)
                 Dim imageFileName As String
                 ' The image path is relative to StartupPath. If the lookup or the load fails, the
                 ' previous image is kept.
-                imageFileName = Trim(o.WhatisImageforLeaveBehind(LeaveBehindID))
+                imageFileName = Trim(myDBInterface.WhatisImageforLeaveBehind(LeaveBehindID))
                 Dim oldImage As Image = Me.picStartup.Image
                 Me.picStartup.Image = New Bitmap(Me.StartupPath + "/" & imageFileName)
                 If oldImage IsNot Nothing Then oldImage.Dispose()
@@ -1037,26 +1031,26 @@ skipwaiting:
     End Sub
 
     Private Sub picStartup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picStartup.Click
-        Dim d As New DbInterface(Me.ConnectionString)
+        Dim myDBInterface As New DbInterface(Me.ConnectionString)
         ' LeaveBehindID 0 means there is no leave-behind. A URL of "NONE" means it has no link.
         If LeaveBehindID = 0 Then Exit Sub
         Dim theURL As String
-        theURL = d.WhatisURLforLeaveBehind(LeaveBehindID)
+        theURL = myDBInterface.WhatisURLforLeaveBehind(LeaveBehindID)
         If theURL = "NONE" Then
             Exit Sub
         End If
         Try
-            Dim x As New frmExternalBrowser(Me.BackColor)
-            x.StartPage = theURL
-            x.Width = 640
-            x.Height = 480
-            x.MinWidth = 640
-            x.MinHeight = 480
-            x.Icon = Me.ParentForm.Icon
+            Dim myBrowser As New frmExternalBrowser(Me.BackColor)
+            myBrowser.StartPage = theURL
+            myBrowser.Width = 640
+            myBrowser.Height = 480
+            myBrowser.MinWidth = 640
+            myBrowser.MinHeight = 480
+            myBrowser.Icon = Me.ParentForm.Icon
 
-            x.StartPosition = FormStartPosition.CenterScreen
+            myBrowser.StartPosition = FormStartPosition.CenterScreen
             ' Non-modal, so playback and the control stay usable while the page is open.
-            x.Show()
+            myBrowser.Show()
         Catch ex As Exception
 
         End Try
@@ -1183,12 +1177,11 @@ skipwaiting:
     ''' </summary>
     Private Function ShouldAskQuestions(ByVal argDalriVelID As Integer) As Boolean
         Dim Conn As OleDbConnection
-        Dim pathtothemdb As String = Me.ConnectionString
         Try
 
 
             'create connection, open 
-            Conn = New OleDbConnection(pathtothemdb)
+            Conn = New OleDbConnection(Me.ConnectionString)
             Conn.Open()
 
             Dim sqlQuestionsStr As String = "SELECT * from DemoGraphics where dalrivelID = ? and answered = 0"

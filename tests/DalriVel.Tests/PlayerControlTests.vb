@@ -3,7 +3,7 @@ Imports AxWMPLib
 Imports Microsoft.Win32
 
 ''' <summary>
-''' P5 to P7: DraleZa's ucMediaPlayer hosted on a form as frmMaster hosts it, on the service's
+''' DraleZa's ucMediaPlayer hosted on a form as frmMaster hosts it, on the service's
 ''' database, with the tests' binex as the player's folder and the folder above it for content.
 ''' </summary>
 Public Class PlayerControlTests
@@ -44,13 +44,13 @@ Public Class PlayerControlTests
             mp.LoadMediaPlayers(fileSet)
             Dim player As AxWindowsMediaPlayer = CType(GetType(DraleZa.ucMediaPlayer).GetField("mediap", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(mp), AxWindowsMediaPlayer())(0)
 
-            ' P5: the files that play, in order, from the folder above the player's.
+            ' The files that play, in order, from the folder above the player's.
             Dim parent As String = Directory.GetParent(startup).FullName
             Assert.Equal({parent & "\a.mpg", parent & "\b.mpg"}, Enumerable.Range(0, player.currentPlaylist.count).Select(Function(i) player.currentPlaylist.Item(i).sourceURL))
             Assert.Equal(WMPLib.WMPPlayState.wmppsPlaying, player.playState)
             Assert.False(Part(mp, "picStartup").Visible)
 
-            ' P6: pause, play, full screen; FF and RW only for the IDs the code names.
+            ' Pause, play, full screen; FF and RW only for the IDs the code names.
             Click(mp, "picPause_Click")
             Assert.Equal(WMPLib.WMPPlayState.wmppsPaused, player.playState)
             Click(mp, "picPlay_Click")
@@ -59,14 +59,14 @@ Public Class PlayerControlTests
             Assert.True(player.fullScreen)
             Assert.False(Part(mp, "picFF").Visible)
 
-            ' P6, P7: stopping shows the leave-behind picture in place of the hidden player.
+            ' Stopping shows the leave-behind picture in place of the hidden player.
             Dim before As Image = Part(mp, "picStartup").Image
             mp.StopPlayers()
             Assert.Equal(WMPLib.WMPPlayState.wmppsStopped, player.playState)
             Assert.False(player.Visible)
             Assert.True(Part(mp, "picStartup").Visible)
             Assert.NotSame(before, Part(mp, "picStartup").Image)
-            ' P7: clicking the picture opens its link in the external browser.
+            ' Clicking the picture opens its link in the external browser.
             Click(mp, "picStartup_Click")
             Dim opened As DraleZa.frmExternalBrowser = Application.OpenForms.OfType(Of DraleZa.frmExternalBrowser)().Single()
             Assert.Equal("http://leave.example/", opened.StartPage)

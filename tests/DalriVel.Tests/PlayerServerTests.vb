@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' P3's age check and P9's channel dialog: DraleZa's ucMediaPlayer hosted as frmMaster hosts it,
+''' The age check and the edit-channels dialog: DraleZa's ucMediaPlayer hosted as frmMaster hosts it,
 ''' with the server stand-in answering the age check.
 ''' </summary>
 <Collection("Server")>
