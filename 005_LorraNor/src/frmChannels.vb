@@ -18,7 +18,6 @@ Public Class frmChannels
     Private Sub cmdSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSet.Click
         Dim nActiveCount As Integer
         Dim bHasPendingContent As Boolean
-        Dim bCancel As Boolean
         Dim sPendingAlert As String
         Dim nChannelContentCount As Integer
 
@@ -85,7 +84,6 @@ Public Class frmChannels
 
         ' The warning comes before any write, so answering No leaves every channel flag and file
         ' status as it was.
-        bCancel = False
         If bHasPendingContent = True Then
             ' Any answer other than Yes cancels. The form is re-enabled here because the Yes path
             ' closes it instead.
@@ -128,7 +126,6 @@ Public Class frmChannels
         Dim oCommand As New OleDbCommand(sSQL, oConnection)
         oCommand.Parameters.AddWithValue("@GroupID", argChannel)
         Dim oReader As OleDbDataReader = oCommand.ExecuteReader()
-        Dim nCount As Integer = 0
         If oReader.Read() Then
             CheckForPendingDownloads = oReader.GetInt32(oReader.GetOrdinal("fCount"))
         Else
@@ -153,7 +150,6 @@ Public Class frmChannels
             Dim sSQL As String = "SELECT enabled from FileGroups where GroupID = " & argGroup.ToString
             Dim oCommand As New OleDbCommand(sSQL, oConnection)
             Dim oReader As OleDbDataReader = oCommand.ExecuteReader()
-            Dim nCount As Integer = 0
             If oReader.Read() Then
                 If oReader.GetInt32(oReader.GetOrdinal("Enabled")) <> 0 Then
                     CheckChannel = True

@@ -31,9 +31,8 @@ Public Class frmMaster
 #Region " Form and Controls Events "
 
     ' ********************************************************************************
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMaster_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim pr As New DraleZa.DSProcesses
-        Dim CmdPid As Integer = 0
 
         ' A count above 1 means another instance is running besides this one. End stops the
         ' process at once, so no Closing or Closed events run.
@@ -116,13 +115,12 @@ Public Class frmMaster
                 Me.Controls.Add(B)
 
                 ' <--- Set Initial Control Properties --->
-                Dim t As New System.EventArgs
                 ' Earlier Resize events fired before these controls were on the form, so layout is
                 ' applied once more now.
-                Form1_Resize(Me, t)
+                frmMaster_Resize(Me, New System.EventArgs)
             End If
         Catch
-            MsgBox(Err.Description.ToString)
+            MsgBox(Err.Description)
         End Try
 
     End Sub
@@ -139,7 +137,7 @@ Public Class frmMaster
 
 
     ' ********************************************************************************
-    Private Sub Form1_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmMaster_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' The sub-steps depend on each other. ResizeMP reads H.Height, and ResizeB reads MP.Top
         ' and MP.Left, so the header must be sized first and the browser last.
         Me.picMissingRequired.Height = Me.Height

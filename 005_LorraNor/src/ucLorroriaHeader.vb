@@ -201,9 +201,9 @@ Public Class ucLorroriaHeader
                         ' item that has no URL.
                         txtAddress.Text = ""
                         txtAddress.Visible = True
-                        Dim TestMNE As New DraleZa.NavHistory.NavItem
-                        TestMNE.NavType = DraleZa.NavHistory.NavTypeEnum.navMneName
-                        CallingForm.NavigateToPage(TestMNE, txtAddress)
+                        Dim objNavItem As New DraleZa.NavHistory.NavItem
+                        objNavItem.NavType = DraleZa.NavHistory.NavTypeEnum.navMneName
+                        CallingForm.NavigateToPage(objNavItem, txtAddress)
                         Exit For
                     Case Else
                         Exit For
@@ -257,10 +257,10 @@ Public Class ucLorroriaHeader
     Private Sub NavigateWeb(ByVal argURL As String)
         ' Empty or all-blank input does nothing.
         If argURL = "" Then Return
-        Dim TestNavigate As New DraleZa.NavHistory.NavItem
-        TestNavigate.NavType = DraleZa.NavHistory.NavTypeEnum.navUrl
-        TestNavigate.URL = argURL
-        CallingForm.NavigateToPage(TestNavigate, txtAddress)
+        Dim objNavItem As New DraleZa.NavHistory.NavItem
+        objNavItem.NavType = DraleZa.NavHistory.NavTypeEnum.navUrl
+        objNavItem.URL = argURL
+        CallingForm.NavigateToPage(objNavItem, txtAddress)
     End Sub
 
     Private Sub picGo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picGo.Click

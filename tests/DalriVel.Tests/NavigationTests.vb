@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports AxSHDocVw
 Imports DraleZa.NavHistory
 
-''' <summary>P2: the header's navigation, through frmMaster's methods that the header calls.</summary>
+''' <summary>The header's navigation, through frmMaster's methods that the header calls.</summary>
 Public Class NavigationTests
 
     <Fact>

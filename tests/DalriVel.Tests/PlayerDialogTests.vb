@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>P10 and P13: the options dialog and the player's own channel dialog, shown and used.</summary>
+''' <summary>The options dialog and the player's own channel dialog, shown and used.</summary>
 Public Class PlayerDialogTests
 
     Private ReadOnly database As String = Install.ServiceDatabase()

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' P1 to P5, P8 and P12: the player run as README starts it, in an install copy whose database the
+''' The player run as README starts it, in an install copy whose database the
 ''' service's maintenance made, with one downloaded video in channel 401 (player-session.sh).
 ''' </summary>
 Public Class PlayerRunTests
@@ -92,14 +92,14 @@ Public Class PlayerRunTests
                 Assert.Equal("6", Install.Value(Registry.CurrentUser, UserKey, "OpenCount").ToString())
                 Assert.Equal("player.exe,1", Install.Value(Registry.ClassesRoot, IconKey, ""))
                 Assert.Equal("second copy exited", File.ReadAllText(Path.Combine(install.Root, "second.txt")).Trim())
-                ' P2: an address shows the browser over the channel menu; Home brings the player back.
+                ' An address shows the browser over the channel menu; Home brings the player back.
                 Assert.Equal(Color.Black.ToArgb(), PixelAt(install, "browsed.png", 313, 378))
                 Assert.NotEqual(Color.Black.ToArgb(), PixelAt(install, "home.png", 313, 378))
-                ' P8: after Yes the video is gone: its set leaves the channel, with its links and file.
+                ' After Yes the video is gone: its set leaves the channel, with its links and file.
                 Assert.Equal(New Object() {-1L}, install.Sql("SELECT GroupID FROM FileSets WHERE FileSetID = 1").ToArray())
                 Assert.Empty(install.Sql("SELECT ContentFileID FROM ContentLink WHERE FileSetID = 1"))
                 Assert.False(File.Exists(Path.Combine(install.Root, "Lorroria DalriVel", "clip.mpg")))
-                ' P12: Web opens the external browser window.
+                ' Web opens the external browser window.
                 Assert.NotEmpty(File.ReadAllText(Path.Combine(install.Root, "web.txt")).Trim())
             Finally
                 restore.ForEach(Sub(r) r())
