@@ -89,7 +89,7 @@ Public Class frmMaster
                 ' This group has to be last!!!  It's const is checked via code and not just added via db
                 ' but I'm not going to do away with it (it's nicer if it's listed in the db).. Just remember
                 ' to make it the last row.
-                dbInterface.AddFileGroups(499, "REQUIRED", "REQUIRED", 1)
+                dbInterface.AddFileGroups(gRequiredGroupID, "REQUIRED", "REQUIRED", 1)
 
 
                 ' <--- Add Controls to Form --->
