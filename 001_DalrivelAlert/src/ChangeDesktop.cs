@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.InteropServices;
 using static DalrivelAlert.RegistryData;
 
 namespace ChangeDesktop
@@ -9,9 +8,6 @@ namespace ChangeDesktop
 	/// </summary>
 	public class Update
 	{
-		[DllImport("shell32.dll")]
-		static extern void SHChangeNotify(SHCNE wEventId, SHCNF uFlags, IntPtr dwItem1, IntPtr dwItem2);
-
 		public void ChangeDeskTop()
 		{
 			SHChangeNotify(SHCNE.SHCNE_ASSOCCHANGED, SHCNF.SHCNF_IDLIST, IntPtr.Zero, IntPtr.Zero);

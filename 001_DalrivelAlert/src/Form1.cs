@@ -193,7 +193,7 @@ namespace DalrivelAlert
 
 
 		[ DllImport( "shell32.dll" ) ]
-		static extern void SHChangeNotify(
+		internal static extern void SHChangeNotify(
 			SHCNE                        fEvents,
 			SHCNF                        fSources,
 			IntPtr                       dwItem1,
